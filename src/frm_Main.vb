@@ -1,0 +1,610 @@
+Option Compare Text
+
+Imports Microsoft.Win32
+Imports System.IO
+Imports System.Management
+Imports System.Net.NetworkInformation
+
+Partial Public Class frm_Main
+
+#Region " フォーム内部定数定義 "
+
+    Private Enum BUTTON_TYPE
+        BUTTON_INFORMATION = 0
+        BUTTON_UPDATE
+        BUTTON_END
+        MAX_BUTTON
+    End Enum
+
+    Private Enum WORK_STATUS
+        WORK_OFF = 0
+        WORK_ON
+    End Enum
+
+    ' USB接続状態 ; 定義
+    Public Enum USBCONNECT_TYPE
+        USB_NONE_CONNECT = 0    'USB未接続
+        USB_CONNECT_IDLE        'USB正常
+        USB_CONNECT_BUSY        'USBビジィ
+        USB_CONNECT_ERROR       'USBエラー
+        USB_CONNECT_WARNING
+        USB_CONNECT_BOOT        'USBブート
+    End Enum
+
+#End Region
+
+#Region " Windows フォーム デザイナー用変数 "
+
+    Private WorkButton() As Button
+
+    Private WorkStatus As WORK_STATUS = WORK_STATUS.WORK_OFF
+    Private USBConnectStatus As USBCONNECT_TYPE = USBCONNECT_TYPE.USB_NONE_CONNECT
+
+    Public Sub New()
+
+        Dim cmdArguLanguage() As String = Environment.GetCommandLineArgs
+
+        Dim idxBuff As Integer
+
+        For idxBuff = 1 To cmdArguLanguage.Length - 1
+            If (0 <> InStr(cmdArguLanguage(idxBuff), "/Language=en", CompareMethod.Text)) Then
+                System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.CreateSpecificCulture("en")
+                System.Threading.Thread.CurrentThread.CurrentUICulture = System.Threading.Thread.CurrentThread.CurrentCulture
+            ElseIf (0 <> InStr(cmdArguLanguage(idxBuff), "/Language=ja", CompareMethod.Text)) Then
+                System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.CreateSpecificCulture("ja")
+                System.Threading.Thread.CurrentThread.CurrentUICulture = System.Threading.Thread.CurrentThread.CurrentCulture
+            ElseIf (0 <> InStr(cmdArguLanguage(idxBuff), "/Language=de", CompareMethod.Text)) Then
+                System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.CreateSpecificCulture("de")
+                System.Threading.Thread.CurrentThread.CurrentUICulture = System.Threading.Thread.CurrentThread.CurrentCulture
+            ElseIf (0 <> InStr(cmdArguLanguage(idxBuff), "/Language=es", CompareMethod.Text)) Then
+                System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.CreateSpecificCulture("es")
+                System.Threading.Thread.CurrentThread.CurrentUICulture = System.Threading.Thread.CurrentThread.CurrentCulture
+            ElseIf (0 <> InStr(cmdArguLanguage(idxBuff), "/Language=fr", CompareMethod.Text)) Then
+                System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.CreateSpecificCulture("fr")
+                System.Threading.Thread.CurrentThread.CurrentUICulture = System.Threading.Thread.CurrentThread.CurrentCulture
+            ElseIf (0 <> InStr(cmdArguLanguage(idxBuff), "/Language=it", CompareMethod.Text)) Then
+                System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.CreateSpecificCulture("it")
+                System.Threading.Thread.CurrentThread.CurrentUICulture = System.Threading.Thread.CurrentThread.CurrentCulture
+            End If
+        Next
+
+        ' この呼び出しは、Windows フォーム デザイナで必要です。
+        InitializeComponent()
+
+    End Sub
+
+#End Region
+
+#Region " フォームの処理 "
+
+    Private Sub frm_Main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        Dim ProcBuff As Process
+
+        Dim cmdArguments() As String
+        Dim idxBuff As Integer
+        Dim verInfo As FileVersionInfo = FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location)
+
+        ImageTempPath = Path.GetTempPath + "TORVONEX\C-4000\Work"
+        UpdateTempPath = Path.GetTempPath + "TORVONEX\C-4000\Update"
+        UpdateSaver = "http://www.torvonex.co.jp"
+        UpdateFolder = "SoftwareUpdate/C4000"
+        AppTitle = My.Resources.MyResources.ReString_C4000Title
+
+        Dim img As Bitmap
+        img = My.Resources.C4000_CommOff
+        PictureImage.Image = img
+
+
+        '--- タイトルバーの設定 ---
+        Me.Text = AppTitle
+        '--- バージョン情報 ---
+        AppVersion = verInfo.ProductMajorPart & "." & verInfo.ProductMinorPart.ToString("D2") & "." & verInfo.ProductBuildPart.ToString("D2")
+        '--- アプリケーション名称 ---
+        AppPath = Application.StartupPath
+        AppFileName = verInfo.OriginalFilename
+
+
+        '--- 起動情報-読み込み ---
+        Call Get_RegistryValue()
+        '--- プロキシ情報-読み込み ---
+        Call Ctr_AppSettingInfor(FILE_CTR_FLAG.FILE_READ)
+
+        '区切り文字列定義
+        Separator = ","
+
+        '--- コマンドラインのチェック ---
+        cmdArguments = System.Environment.GetCommandLineArgs()
+
+        For idxBuff = 1 To cmdArguments.Length - 1
+            If (0 <> InStr(cmdArguments(idxBuff), "/TORVONEX", CompareMethod.Text)) Then
+                DebugMode = True
+            ElseIf (0 <> InStr(cmdArguments(idxBuff), "/UPDATE", CompareMethod.Text)) Then
+                UpdateCompletion = True
+            ElseIf (0 <> InStr(cmdArguments(idxBuff), "/UpInfo", CompareMethod.Text)) Then
+                UpdateSaver = cmdArguments(idxBuff).Substring(InStr(cmdArguments(idxBuff), "="))
+            ElseIf (0 <> InStr(cmdArguments(idxBuff), "/UpFolder", CompareMethod.Text)) Then
+                UpdateFolder = cmdArguments(idxBuff).Substring(InStr(cmdArguments(idxBuff), "="))
+            End If
+        Next
+
+        ProcBuff = Process.GetCurrentProcess()
+        If (1 < Process.GetProcessesByName(ProcBuff.ProcessName).Length) Then
+            End
+        End If
+
+        '--- ボタンイベント初期化 ---
+        WorkButton = {Button_Infor, Button_Update, Button_End}
+        For idxBuff = 0 To BUTTON_TYPE.MAX_BUTTON - 1
+            AddHandler WorkButton(idxBuff).Click, AddressOf Me.WorkButton_Click
+            WorkButton(idxBuff).Tag = idxBuff
+        Next
+
+        '--- USB用メモリ確保 ---
+        Command.Data = New Byte(64) {}
+        Response.Data = New Byte(4160) {}
+
+        '--- USB接続情報確認 ---
+        IntervalTimer_Tick(Nothing, Nothing)
+
+        '--- 機種情報初期化 ---
+        ModelList.Visible = False
+
+
+
+        Me.Show()
+
+
+        If (True = UpdateCompletion) Then
+            Dim Update4Form As New frm_Update4
+            Update4Form.UpdateCompReq = UPDATE_COMP_REQ.UPDATE_COMP_REQ_ON
+            Update4Form.Button_Cancel.Enabled = False
+            Update4Form.ShowDialog()
+            Update4Form.Dispose()
+
+            If (USBConnectStatus <> USBCONNECT_TYPE.USB_NONE_CONNECT) Then
+                USBCtr.CommandCtr_String("RT0", Response, Class_USBCtr.ERROR_TYPE.ERR_CHECK, Class_USBCtr.CMD_TYPE.CMD_NORMAL)
+                WorkStatus = WORK_STATUS.WORK_OFF
+            End If
+        End If
+
+    End Sub
+
+    ' メイン・ウィンドウが閉じるとき
+    Private Sub frm_Main_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+
+        '--- プロキシ情報-書き出し ---
+        Call Ctr_AppSettingInfor(FILE_CTR_FLAG.FILE_WRITE)
+        USBCtr = Nothing
+
+    End Sub
+
+    Private Sub WorkButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        Dim TargetBtn As frm_Main.BUTTON_TYPE
+        Dim COMM_EXEC_STATUS As Long
+        Dim COMM_RETRY_COUNT As Integer = 0
+
+        IntervalTimer.Enabled = False
+
+        TargetBtn = CType(CInt(DirectCast(sender, Button).Tag), BUTTON_TYPE)
+
+        If (BUTTON_TYPE.BUTTON_END <> TargetBtn) Then
+
+            WorkStatus = WORK_STATUS.WORK_ON
+
+            ModelType = MODEL_CODE.MODEL_C4000
+            DestinationCountry = DESTINATION_COUNTRY.COUNTRY_USA
+
+            With USBCtr
+                While 1
+                    Select Case (COMM_RETRY_COUNT)
+                        Case 0
+                            COMM_EXEC_STATUS = .CommandCtr_String("RT1", Response, Class_USBCtr.ERROR_TYPE.ERR_CHECK, Class_USBCtr.CMD_TYPE.CMD_NORMAL)
+                        Case 1
+                            COMM_EXEC_STATUS = .CommandCtr_String("MN", Response, Class_USBCtr.ERROR_TYPE.ERR_CHECK, Class_USBCtr.CMD_TYPE.CMD_NORMAL)
+                        Case 2
+                            ModelType = MODEL_CODE.MODEL_C4000
+                        Case 3
+                            '--- 販売国の問い合わせ ---
+                            If (BUTTON_TYPE.BUTTON_UPDATE <> TargetBtn) Then
+                                COMM_EXEC_STATUS = .CommandCtr_String("SAr", Response, Class_USBCtr.ERROR_TYPE.ERR_CHECK, Class_USBCtr.CMD_TYPE.CMD_NORMAL)
+                            Else
+                                COMM_RETRY_COUNT += 3
+                            End If
+                        Case 4
+                            ResString = .Binary2String(Response).ToString
+                            DestinationCountry = CType(CInt(ResString), DESTINATION_COUNTRY)
+                        Case 5
+                            COMM_EXEC_STATUS = .CommandCtr_String("FTr", Response, Class_USBCtr.ERROR_TYPE.ERR_CHECK, Class_USBCtr.CMD_TYPE.CMD_NORMAL)
+                        Case 6
+                            ResString = .Binary2String(Response).ToString
+                            ftcdMonitor = CType(CInt(ResString), FT_CD_CTR)
+                    End Select
+
+                    If (0 = COMM_EXEC_STATUS) Then
+                        COMM_RETRY_COUNT += 1
+                    Else
+                        COMM_RETRY_COUNT = 7
+                    End If
+
+                    If (7 <= COMM_RETRY_COUNT) Then
+                        Exit While
+                    End If
+                End While
+            End With
+
+            Select Case (TargetBtn)
+                Case BUTTON_TYPE.BUTTON_INFORMATION
+                    Dim frmModelInfor As frm_ModelInformation = New frm_ModelInformation
+                    frmModelInfor.ShowDialog()
+                    frmModelInfor.Dispose()
+                Case BUTTON_TYPE.BUTTON_UPDATE
+                    Call Ctr_Update()
+            End Select
+
+            COMM_EXEC_STATUS = USBCtr.CommandCtr_String("RT0", Response, Class_USBCtr.ERROR_TYPE.ERR_CHECK, Class_USBCtr.CMD_TYPE.CMD_NORMAL)
+            WorkStatus = WORK_STATUS.WORK_OFF
+        Else
+            Me.Close()
+        End If
+
+        IntervalTimer.Enabled = True
+
+    End Sub
+
+    Private Sub IntervalTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles IntervalTimer.Tick
+
+        Dim NewUSBConnectStatus As USBCONNECT_TYPE
+
+        ' 時刻表示
+        If (Status_Time.Text <> DateTime.Now.ToString("t")) Then
+            Status_Date.Text = DateTime.Now.ToString("d")
+            Status_Time.Text = DateTime.Now.ToString("t")
+        End If
+
+        IntervalTimer.Enabled = False
+
+        If (WorkStatus = WORK_STATUS.WORK_OFF) Then
+            NewUSBConnectStatus = USB_ConnectCheck(True)
+            If (NewUSBConnectStatus <> USBConnectStatus) Then
+                USBConnectStatus = NewUSBConnectStatus
+                Select Case USBConnectStatus
+                    Case USBCONNECT_TYPE.USB_NONE_CONNECT
+                        Button_Infor.Enabled = False
+                        Button_Update.Enabled = False
+                        Status_USB.Text = My.Resources.MyResources.ReString_NoneConnect
+                        Dim img As Bitmap
+                        img = My.Resources.C4000_CommOff
+                        PictureImage.Image = img
+                    Case USBCONNECT_TYPE.USB_CONNECT_IDLE
+                        Button_Infor.Enabled = True
+                        Button_Update.Enabled = True
+                        Status_USB.Text = My.Resources.MyResources.ReString_ConnectIdle
+                        Dim img As Bitmap
+                        img = My.Resources.C4000_CommOn
+                        PictureImage.Image = img
+                    Case USBCONNECT_TYPE.USB_CONNECT_BUSY
+                        Button_Infor.Enabled = False
+                        Button_Update.Enabled = False
+                        Status_USB.Text = My.Resources.MyResources.ReString_ConnectBusy
+                        Dim img As Bitmap
+                        img = My.Resources.C4000_CommOn
+                        PictureImage.Image = img
+                    Case USBCONNECT_TYPE.USB_CONNECT_ERROR
+                        Button_Infor.Enabled = False
+                        Button_Update.Enabled = True
+                        Status_USB.Text = My.Resources.MyResources.ReString_ConnectError
+                        Dim img As Bitmap
+                        img = My.Resources.C4000_Error
+                        PictureImage.Image = img
+                    Case USBCONNECT_TYPE.USB_CONNECT_WARNING
+                        Button_Infor.Enabled = True
+                        Button_Update.Enabled = True
+                        Status_USB.Text = My.Resources.MyResources.ReString_ConnectIdle
+                        Dim img As Bitmap
+                        img = My.Resources.C4000_CommOn
+                        PictureImage.Image = img
+                    Case USBCONNECT_TYPE.USB_CONNECT_BOOT
+                        Button_Infor.Enabled = False
+                        Button_Update.Enabled = True
+                        Status_USB.Text = My.Resources.MyResources.ReString_ConnectError
+                        Dim img As Bitmap
+                        img = My.Resources.C4000_Error
+                        PictureImage.Image = img
+                End Select
+            End If
+        End If
+
+        IntervalTimer.Enabled = True
+
+    End Sub
+
+    Public Function USB_ConnectCheck(ByVal ModelCheck As Boolean) As frm_Main.USBCONNECT_TYPE
+
+        Dim COMM_EXEC_STATUS As Long
+        Dim USBConnectType As frm_Main.USBCONNECT_TYPE
+
+        While (True)
+            With USBCtr
+                USBConnectType = USBCONNECT_TYPE.USB_NONE_CONNECT
+
+                COMM_EXEC_STATUS = .USB_ConnectControl(Class_USBCtr.DEVICECTR_TYPE.DEVICE_OPEN)
+                If (COMM_EXEC_STATUS <> 0) Then
+                    Exit While
+                End If
+
+                COMM_EXEC_STATUS = .CommandCtr_String("ST", Response, Class_USBCtr.ERROR_TYPE.ERR_NONE_CHECK, Class_USBCtr.CMD_TYPE.CMD_NORMAL)
+                If (COMM_EXEC_STATUS <> 0) Then
+                    Exit While
+                End If
+
+                If (1 = (Response.Data(2) And 1)) Then              'HEX_BIN_00000001
+                    USBConnectType = USBCONNECT_TYPE.USB_CONNECT_BUSY
+                ElseIf (2 = (Response.Data(2) And 2)) Then          'HEX_BIN_00000010
+                    COMM_EXEC_STATUS = .CommandCtr_String("RT0", Response, Class_USBCtr.ERROR_TYPE.ERR_NONE_CHECK, Class_USBCtr.CMD_TYPE.CMD_NORMAL)
+                    USBConnectType = USBCONNECT_TYPE.USB_CONNECT_BUSY
+                ElseIf (16 = (Response.Data(2) And 16)) Then        'HEX_BIN_00010000
+                    USBConnectType = USBCONNECT_TYPE.USB_CONNECT_ERROR
+                ElseIf (8 = (Response.Data(2) And 8)) Then          'HEX_BIN_00001000
+                    USBConnectType = USBCONNECT_TYPE.USB_CONNECT_WARNING
+                Else
+                    USBConnectType = USBCONNECT_TYPE.USB_CONNECT_IDLE
+                End If
+
+                If (ModelCheck = True) Then
+                    Select Case USBConnectType
+                        Case USBCONNECT_TYPE.USB_CONNECT_IDLE, USBCONNECT_TYPE.USB_CONNECT_WARNING
+                            COMM_EXEC_STATUS = .CommandCtr_String("RT0", Response, Class_USBCtr.ERROR_TYPE.ERR_NONE_CHECK, Class_USBCtr.CMD_TYPE.CMD_NORMAL)
+                            If (0 = COMM_EXEC_STATUS) And (Response.Length <> 6) Then
+                                USBConnectType = USBCONNECT_TYPE.USB_CONNECT_BOOT
+                            End If
+                    End Select
+                End If
+                Exit While
+            End With
+        End While
+        USB_ConnectCheck = USBConnectType
+
+    End Function
+
+    Private Sub Get_RegistryValue()
+        Dim regkey(3) As RegistryKey
+
+        If (True = Environment.Is64BitOperatingSystem) Then
+            regkey(1) = Registry.LocalMachine.OpenSubKey("SOFTWARE\WOW6432Node\TORVONEX CORPORATION\C-4000\Utility")
+            regkey(2) = Registry.LocalMachine.OpenSubKey("SOFTWARE\WOW6432Node\TORVONEX CORPORATION\C-4000\C-4000 Manual")
+        Else
+            regkey(1) = Registry.LocalMachine.OpenSubKey("SOFTWARE\TORVONEX CORPORATION\C-4000\Utility")
+            regkey(2) = Registry.LocalMachine.OpenSubKey("SOFTWARE\TORVONEX CORPORATION\C-4000\C-4000 Manual")
+        End If
+
+        With UpdateInfor(COM_INFOR_TYPE.COM_INFOR_TYPE_ANALYZE)
+            If (regkey(1) Is Nothing) Then
+                .BeforeVersion = ""
+                .InstPath = ""
+                .InstLanguage = ""
+            Else
+                Try
+                    .BeforeVersion = regkey(1).GetValue("Version")
+                    .InstPath = regkey(1).GetValue("Path")
+                    .InstLanguage = regkey(1).GetValue("Language")
+                Catch exNull As System.NullReferenceException
+                    .BeforeVersion = ""
+                    .InstPath = ""
+                    .InstLanguage = ""
+                End Try
+                regkey(1).Close()
+            End If
+        End With
+
+        With UpdateInfor(COM_INFOR_TYPE.COM_INFOR_TYPE_MANUAL)
+            If (regkey(2) Is Nothing) Then
+                .BeforeVersion = ""
+                .InstPath = ""
+                .InstLanguage = ""
+            Else
+                Try
+                    .BeforeVersion = regkey(2).GetValue("Version")
+                    .InstPath = regkey(2).GetValue("Path")
+                    .InstLanguage = regkey(2).GetValue("Language")
+                Catch exNull As System.NullReferenceException
+                    .BeforeVersion = ""
+                    .InstPath = ""
+                    .InstLanguage = ""
+                End Try
+                regkey(2).Close()
+            End If
+        End With
+
+    End Sub
+
+    Private Sub Ctr_AppSettingInfor(ByVal CtrFlag As FILE_CTR_FLAG)
+
+        Dim regkey As RegistryKey
+        Dim Password(0) As Byte
+
+        With AppSettingInfor.ProxyCtr
+            Select Case CtrFlag
+                Case FILE_CTR_FLAG.FILE_READ
+                    If (True = Environment.Is64BitOperatingSystem) Then
+                        regkey = Registry.CurrentUser.OpenSubKey("SOFTWARE\WOW6432Node\TORVONEX CORPORATION\C-4000\Setting")
+                    Else
+                        regkey = Registry.CurrentUser.OpenSubKey("SOFTWARE\TORVONEX CORPORATION\C-4000\Setting")
+                    End If
+
+                    If (regkey Is Nothing) Then
+                        .Type = PROXY_TYPE.PROXY_DEFAULT
+                        .Address = ""
+                        .Port = ""
+                        .Name = ""
+                        .Password = ""
+                    Else
+                        Try
+                            .Type = CType(CInt(regkey.GetValue("Type")), PROXY_TYPE)
+                            .Address = regkey.GetValue("Address")
+                            .Port = regkey.GetValue("Port")
+                            .Name = regkey.GetValue("Name")
+                            Password = CType(regkey.GetValue("Password"), Byte())
+                            If (Password Is Nothing) Then
+                                .Password = ""
+                            Else
+                                .Password = System.Text.Encoding.UTF8.GetString(Password)
+                                .Password = PasswordCryptogram(.Password)
+                            End If
+                        Catch exNull As System.NullReferenceException
+                            .Type = PROXY_TYPE.PROXY_DEFAULT
+                            .Address = ""
+                            .Port = ""
+                            .Name = ""
+                            .Password = ""
+                        End Try
+                        regkey.Close()
+                    End If
+                Case FILE_CTR_FLAG.FILE_WRITE
+                    If (True = Environment.Is64BitOperatingSystem) Then
+                        regkey = Registry.CurrentUser.CreateSubKey("SOFTWARE\WOW6432Node\TORVONEX CORPORATION\C-4000\Setting")
+                    Else
+                        regkey = Registry.CurrentUser.CreateSubKey("SOFTWARE\TORVONEX CORPORATION\C-4000\Setting")
+                    End If
+
+                    If (Not regkey Is Nothing) Then
+                        Try
+                            regkey.SetValue("Type", .Type, RegistryValueKind.DWord)
+                            regkey.SetValue("Address", .Address, RegistryValueKind.String)
+                            regkey.SetValue("Port", .Port, RegistryValueKind.String)
+                            regkey.SetValue("Name", .Name, RegistryValueKind.String)
+                            .Password = PasswordCryptogram(.Password)
+                            Password = System.Text.Encoding.UTF8.GetBytes(.Password)
+                            regkey.SetValue("Password", Password, RegistryValueKind.Binary)
+                        Catch exNull As System.NullReferenceException
+                        End Try
+                        regkey.Close()
+                    End If
+            End Select
+
+        End With
+
+    End Sub
+
+    Public Function PasswordCryptogram(ByVal CryptData As String) As String
+        Dim ResData As String = ""
+        Dim LoopA As Integer
+        Dim Index As Integer = 1
+
+        For LoopA = 1 To CryptData.Length
+            ResData &= Chr(Asc(CryptData.Substring(LoopA - 1, 1)) Xor Asc("TORVONEX CORPORATION".Substring(Index - 1, 1)))
+            Index += 1
+            If (Index > "TORVONEX CORPORATION".Length) Then
+                Index = 1
+            End If
+        Next
+        PasswordCryptogram = ResData
+
+    End Function
+
+    ' アップデートウィザード初期化
+    Private Sub Ctr_Update()
+        Dim idx As Integer = 0
+
+        If (True = NetworkInterface.GetIsNetworkAvailable()) Then
+            While (True)
+                Select Case idx
+                    Case 0
+                        Dim Update1Form As New frm_Update1
+
+                        ' 保存されている情報の読み直し
+                        Call Get_RegistryValue()
+
+                        Dim Update1_rst As System.Windows.Forms.DialogResult = Update1Form.ShowDialog()
+                        Select Case Update1_rst
+                            Case DialogResult.Cancel
+                                GoTo CancelExit
+                            Case DialogResult.Yes
+                                idx += 1
+                            Case DialogResult.No
+                                idx -= 1
+                        End Select
+                        Update1Form.Dispose()
+                    Case 1
+                        Dim Update2Form As New frm_Update2
+                        Dim Update2_rst As System.Windows.Forms.DialogResult = Update2Form.ShowDialog()
+                        Select Case Update2_rst
+                            Case DialogResult.Cancel
+                                GoTo CancelExit
+                            Case DialogResult.Yes
+                                idx += 1
+                            Case DialogResult.No
+                                idx -= 1
+                        End Select
+                        Update2Form.Dispose()
+                    Case 2
+                        Dim Update3Form As New frm_Update3
+                        Dim Update3_rst As System.Windows.Forms.DialogResult = Update3Form.ShowDialog()
+                        Select Case Update3_rst
+                            Case DialogResult.Cancel
+                                GoTo CancelExit
+                            Case DialogResult.Yes
+                                idx += 1
+                            Case DialogResult.No
+                                idx -= 1
+                        End Select
+                        Update3Form.Dispose()
+                    Case 3
+                        Dim Update4Form As New frm_Update4
+                        Update4Form.UpdateCompReq = UPDATE_COMP_REQ.UPDATE_COMP_REQ_OFF
+                        Update4Form.ShowDialog()
+                        idx += 1
+                        Update4Form.Dispose()
+                    Case Else
+                        Exit While
+                End Select
+            End While
+        Else
+            MessageBox.Show(My.Resources.MyResources.ReString_UpdateMsg12, My.Resources.MyResources.ReString_UpdateLabel2, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End If
+
+CancelExit:
+
+    End Sub
+
+    Public Sub Wait_Restart()
+
+        USBCtr.USB_ConnectControl(Class_USBCtr.DEVICECTR_TYPE.DEVICE_CLOSE)
+        WorkStatus = WORK_STATUS.WORK_OFF
+
+        Me.IntervalTimer_Tick(Nothing, Nothing)
+        Do
+            Application.DoEvents()
+            '--- 起動確認 ---
+        Loop Until (USBConnectStatus = USBCONNECT_TYPE.USB_CONNECT_IDLE Or _
+                    USBConnectStatus = USBCONNECT_TYPE.USB_CONNECT_WARNING)
+
+        WorkStatus = WORK_STATUS.WORK_ON
+        IntervalTimer.Enabled = False
+
+
+    End Sub
+
+#End Region
+
+    Private Sub Menu_Manual_Click(sender As Object, e As EventArgs) Handles Menu_Manual.Click
+
+        Dim ManualPath As String = AppPath & "\C-4000 Utility Software Guide_" & UpdateInfor(COM_INFOR_TYPE.COM_INFOR_TYPE_ANALYZE).InstLanguage & ".pdf"
+
+        If (True = File.Exists(ManualPath)) Then
+            System.Diagnostics.Process.Start(ManualPath)
+            System.Diagnostics.Process.Start(ManualPath)
+        End If
+
+    End Sub
+
+    Private Sub Menu_VerInfor_Click(sender As Object, e As EventArgs) Handles Menu_VerInfor.Click
+        Dim fomVersion As New frm_VersionInfor
+
+        fomVersion.ShowDialog()
+        fomVersion.Dispose()
+
+    End Sub
+
+End Class

@@ -1,0 +1,25 @@
+Imports System.Drawing
+Public Class frm_VersionInfor
+
+    Private Sub frm_VersionInforvb_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+        'Varという変数を宣言し空のアイコンを作る
+        Dim Var As Bitmap = New Bitmap(32, 32)
+        ' A PictureBox shows an Image, not an Icon, so the icon is painted into this 32x32 bitmap
+        ' first.
+        Dim g As Graphics = Graphics.FromImage(Var)
+
+        'アプリ情報表示
+        Label_Title.Text = My.Resources.MyResources.ReString_C4000Title
+        Label_Copyright.Visible = True
+        'アイコン描画
+        g.DrawIcon(My.Resources.Resources.C4000_Utility, 0, 0)
+        g.Dispose()
+        'イメージ設定
+        PictureBox1.Image = Var
+
+        'バージョン情報表示
+        Label_Version.Text = "Ver" + AppVersion
+
+    End Sub
+
+End Class
