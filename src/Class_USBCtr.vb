@@ -393,34 +393,34 @@ Public Class Class_USBCtr
             Select Case ErrCode
                 Case SKIO_STS_ACKNAK
                     'NAK受信
-                    strErrorMSG = My.Resources.ReString_Comm_ACKNAK & vbCrLf _
+                    strErrorMSG = My.Resources.MyResources.ReString_Comm_ACKNAK & vbCrLf _
                                 & "Command=" & Me.CommandString & vbCrLf _
                                 & "Command Error Information=" & Convert.ToString(NAKType, 16)
                 ' An execute error shows the same text as a missing device.
                 Case SKIO_STS_EXECUTE_ERR
                     'デバイス関連
-                    strErrorMSG = My.Resources.ReString_Comm_NoneDevice
+                    strErrorMSG = My.Resources.MyResources.ReString_Comm_NoneDevice
                 Case SKIO_STS_NONE_DEVICE
-                    strErrorMSG = My.Resources.ReString_Comm_NoneDevice
+                    strErrorMSG = My.Resources.MyResources.ReString_Comm_NoneDevice
                 Case SKIO_STS_HANDLE_ERR
-                    strErrorMSG = My.Resources.ReString_Comm_Handle
+                    strErrorMSG = My.Resources.MyResources.ReString_Comm_Handle
                 Case SKIO_STS_PARAM_ERR
-                    strErrorMSG = My.Resources.ReString_Comm_Paramr
+                    strErrorMSG = My.Resources.MyResources.ReString_Comm_Paramr
                 Case SKIO_STS_MEM_ALLOC_ERR
-                    strErrorMSG = My.Resources.ReString_Comm_MemAlloc
+                    strErrorMSG = My.Resources.MyResources.ReString_Comm_MemAlloc
                 Case SKIO_STS_CREATE_EVENT_ERR
-                    strErrorMSG = My.Resources.ReString_Comm_CreateEvent
+                    strErrorMSG = My.Resources.MyResources.ReString_Comm_CreateEvent
                 Case SKIO_STS_WAIT_TIMEOUT
-                    strErrorMSG = My.Resources.ReString_Comm_Timeout
+                    strErrorMSG = My.Resources.MyResources.ReString_Comm_Timeout
                 ' For a negative code, Convert.ToString on a Long gives all 16 hex digits, e.g. -1
                 ' shows as ffffffffffffffff.
                 Case Else
                     'その他
-                    strErrorMSG = My.Resources.ReString_Comm_Else & " (Code=" & Convert.ToString(ErrCode, 16) & ")"
+                    strErrorMSG = My.Resources.MyResources.ReString_Comm_Else & " (Code=" & Convert.ToString(ErrCode, 16) & ")"
             End Select
             ' The dialog is modal, so the calling command does not return until it is dismissed.
             MessageBox.Show(strErrorMSG, _
-                            My.Resources.ReString_Comm_Title, _
+                            My.Resources.MyResources.ReString_Comm_Title, _
                             MessageBoxButtons.OK, _
                             MessageBoxIcon.Error)    'エラーメッセージ
         End If

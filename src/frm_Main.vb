@@ -379,7 +379,7 @@ Partial Public Class frm_Main
             regkey(2) = Registry.LocalMachine.OpenSubKey("SOFTWARE\TORVONEX CORPORATION\C-4000\C-4000 Manual")
         End If
 
-        With UpdateInfor(COM_INFOR_TYPE.COM_INFOR_TYPE_ANALYZE)
+        With UpdateInfor(UPDATE_ITEM.ITEM_UTILITY)
             If (regkey(1) Is Nothing) Then
                 .BeforeVersion = ""
                 .InstPath = ""
@@ -398,7 +398,7 @@ Partial Public Class frm_Main
             End If
         End With
 
-        With UpdateInfor(COM_INFOR_TYPE.COM_INFOR_TYPE_MANUAL)
+        With UpdateInfor(UPDATE_ITEM.ITEM_C4000MANUAL)
             If (regkey(2) Is Nothing) Then
                 .BeforeVersion = ""
                 .InstPath = ""
@@ -590,10 +590,9 @@ CancelExit:
 
     Private Sub Menu_Manual_Click(sender As Object, e As EventArgs) Handles Menu_Manual.Click
 
-        Dim ManualPath As String = AppPath & "\C-4000 Utility Software Guide_" & UpdateInfor(COM_INFOR_TYPE.COM_INFOR_TYPE_ANALYZE).InstLanguage & ".pdf"
+        Dim ManualPath As String = AppPath & "\C-4000 Utility Software Guide_" & UpdateInfor(UPDATE_ITEM.ITEM_UTILITY).InstLanguage & ".pdf"
 
         If (True = File.Exists(ManualPath)) Then
-            System.Diagnostics.Process.Start(ManualPath)
             System.Diagnostics.Process.Start(ManualPath)
         End If
 

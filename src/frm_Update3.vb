@@ -39,7 +39,7 @@ Public Class frm_Update3
             '**************************************************
             '* Set C4000 Manual Name
             '**************************************************
-            Check_Manual.Text = My.Resources.ReString_C4000Manual
+            Check_Manual.Text = My.Resources.MyResources.ReString_C4000Manual
 
             '**************************************************
             '* Check Local Version(UpdateCheck) of C4000 Manual
@@ -63,7 +63,7 @@ Public Class frm_Update3
             '**************************************************
             '* Set C4000 Utility Name
             '**************************************************
-            Check_Utility.Text = My.Resources.ReString_C4000Title
+            Check_Utility.Text = My.Resources.MyResources.ReString_C4000Title
 
             '**************************************************
             '* Check Local Version(UpdateCheck) of Utility
@@ -84,9 +84,9 @@ Public Class frm_Update3
 
 
         If (Check_FW.Enabled Or Check_Manual.Enabled Or Check_Utility.Enabled) Then
-            Label_Message.Text = My.Resources.ReString_UpdateMsg1
+            Label_Message.Text = My.Resources.MyResources.ReString_UpdateMsg1
         Else
-            Label_Message.Text = My.Resources.ReString_UpdateMsg2
+            Label_Message.Text = My.Resources.MyResources.ReString_UpdateMsg2
             ' Button_Cancel still closes with DialogResult.Cancel; only its caption changes.
             Button_Cancel.Text = "OK"
             Button_TurnBack.Enabled = False

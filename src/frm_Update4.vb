@@ -66,8 +66,8 @@ Public Class frm_Update4
                 Directory.CreateDirectory(UpdateTempPath)
 
             End If
-            Label_Title1.Text = My.Resources.ReString_UpdateLabel1
-            Label_Title2.Text = My.Resources.ReString_UpdateLabel2
+            Label_Title1.Text = My.Resources.MyResources.ReString_UpdateLabel1
+            Label_Title2.Text = My.Resources.MyResources.ReString_UpdateLabel2
 
             Me.Show()
             Me.Activate()
@@ -105,7 +105,7 @@ Public Class frm_Update4
             Catch myException As Exception
             End Try
         Else
-            Me.Label_UpdateMsg.Text = My.Resources.ReString_UpdateMsg19
+            Me.Label_UpdateMsg.Text = My.Resources.MyResources.ReString_UpdateMsg19
         End If
 
         Me.Button_OK.Enabled = True
@@ -130,14 +130,14 @@ Public Class frm_Update4
                 Button_Cancel.Enabled = True
                 Label_GetCount.Text = Progress_FileGet.Value.ToString & "%"
                 Label_SetCount.Text = Progress_Update.Value.ToString & "%"
-                Label_UpdateMsg.Text = My.Resources.ReString_UpdateMsg4
+                Label_UpdateMsg.Text = My.Resources.MyResources.ReString_UpdateMsg4
 
 
-                Label_Title1.Text = My.Resources.ReString_UpdateLabel1
+                Label_Title1.Text = My.Resources.MyResources.ReString_UpdateLabel1
                 If Copy_SaverFile(.UpdateFileName, .CopyFileName, .FileSize) Then
-                    Label_UpdateMsg.Text = My.Resources.ReString_UpdateMsg8
+                    Label_UpdateMsg.Text = My.Resources.MyResources.ReString_UpdateMsg8
 
-                    Label_Title2.Text = My.Resources.ReString_UpdateLabel2
+                    Label_Title2.Text = My.Resources.MyResources.ReString_UpdateLabel2
                     Progress_Update.Value = 0
                     Button_Cancel.Enabled = False
                     Dim loopc As Integer
@@ -167,13 +167,13 @@ Public Class frm_Update4
                     Loop While loopc < 6
                     Ctr_UpdateModuleFW = funcRes
                 Else
-                    Label_UpdateMsg.Text = My.Resources.ReString_UpdateMsg14
+                    Label_UpdateMsg.Text = My.Resources.MyResources.ReString_UpdateMsg14
                     Ctr_UpdateModuleFW = False
                 End If
 
             End With
         Catch myException As Exception
-            Label_UpdateMsg.Text = My.Resources.ReString_UpdateMsg14
+            Label_UpdateMsg.Text = My.Resources.MyResources.ReString_UpdateMsg14
             Ctr_UpdateModuleFW = False
         End Try
 
@@ -199,14 +199,14 @@ Public Class frm_Update4
                 Button_Cancel.Enabled = True
                 Label_GetCount.Text = Progress_FileGet.Value.ToString & "%"
                 Label_SetCount.Text = Progress_Update.Value.ToString & "%"
-                Label_UpdateMsg.Text = My.Resources.ReString_UpdateMsg5
+                Label_UpdateMsg.Text = My.Resources.MyResources.ReString_UpdateMsg5
 
 
-                Label_Title1.Text = My.Resources.ReString_UpdateLabel1
+                Label_Title1.Text = My.Resources.MyResources.ReString_UpdateLabel1
                 If Copy_SaverFile(.UpdateFileName, .CopyFileName, .FileSize) Then
-                    Label_UpdateMsg.Text = My.Resources.ReString_UpdateMsg9
+                    Label_UpdateMsg.Text = My.Resources.MyResources.ReString_UpdateMsg9
 
-                    Label_Title2.Text = My.Resources.ReString_UpdateLabel2
+                    Label_Title2.Text = My.Resources.MyResources.ReString_UpdateLabel2
                     Button_Cancel.Enabled = False
                     'Run installer
                     Dim exProc As Process = Process.Start(.CopyFileName)
@@ -218,13 +218,13 @@ Public Class frm_Update4
                     Label_SetCount.Text = Progress_Update.Value.ToString & "%"
                     ProcessWait(WAIT_TIME)
                 Else
-                    Label_UpdateMsg.Text = My.Resources.ReString_UpdateMsg15
+                    Label_UpdateMsg.Text = My.Resources.MyResources.ReString_UpdateMsg15
                     Ctr_UpdateModuleManual = False
                 End If
 
             End With
         Catch myException As Exception
-            Label_UpdateMsg.Text = My.Resources.ReString_UpdateMsg15
+            Label_UpdateMsg.Text = My.Resources.MyResources.ReString_UpdateMsg15
             Ctr_UpdateModuleManual = False
         End Try
 
@@ -247,14 +247,14 @@ Public Class frm_Update4
                 Progress_Update.Value = 0
                 Label_GetCount.Text = Progress_FileGet.Value.ToString & "%"
                 Label_SetCount.Text = Progress_Update.Value.ToString & "%"
-                Label_UpdateMsg.Text = My.Resources.ReString_UpdateMsg6
+                Label_UpdateMsg.Text = My.Resources.MyResources.ReString_UpdateMsg6
 
 
-                Label_Title1.Text = My.Resources.ReString_UpdateLabel1
+                Label_Title1.Text = My.Resources.MyResources.ReString_UpdateLabel1
 
                 If Copy_SaverFile(.UpdateFileName, .CopyFileName, .FileSize) Then
-                    Label_UpdateMsg.Text = My.Resources.ReString_UpdateMsg10
-                    Label_Title2.Text = My.Resources.ReString_UpdateLabel2
+                    Label_UpdateMsg.Text = My.Resources.MyResources.ReString_UpdateMsg10
+                    Label_Title2.Text = My.Resources.MyResources.ReString_UpdateLabel2
 
                     'Run installer
                     Dim exProc As Process = Process.Start(.CopyFileName)
@@ -265,14 +265,14 @@ Public Class frm_Update4
                     Me.Close()
                     Application.Exit()
                 Else
-                    Label_UpdateMsg.Text = My.Resources.ReString_UpdateMsg16
+                    Label_UpdateMsg.Text = My.Resources.MyResources.ReString_UpdateMsg16
                     Ctr_UpdateModuleUtility = False
                 End If
 
 
             End With
         Catch myException As Exception
-            Label_UpdateMsg.Text = My.Resources.ReString_UpdateMsg16
+            Label_UpdateMsg.Text = My.Resources.MyResources.ReString_UpdateMsg16
             Ctr_UpdateModuleUtility = False
         End Try
 
@@ -374,9 +374,9 @@ Public Class frm_Update4
     End Function
 
     Public Sub UpDate_Comp()
-        Label_UpdateMsg.Text = My.Resources.ReString_UpdateComp
-        Label_Title1.Text = My.Resources.ReString_UpdateLabel1
-        Label_Title2.Text = My.Resources.ReString_UpdateLabel2
+        Label_UpdateMsg.Text = My.Resources.MyResources.ReString_UpdateComp
+        Label_Title1.Text = My.Resources.MyResources.ReString_UpdateLabel1
+        Label_Title2.Text = My.Resources.MyResources.ReString_UpdateLabel2
 
         Label_GetCount.Text = "100%"
         Label_SetCount.Text = "100%"
@@ -643,7 +643,7 @@ Public Class frm_Update4
         Wait_ReConnect = True
 
         'Reboot
-        Label_UpdateMsg.Text = My.Resources.ReString_UpdateMsg18
+        Label_UpdateMsg.Text = My.Resources.MyResources.ReString_UpdateMsg18
         Progress_Update.Style = ProgressBarStyle.Marquee
         Progress_Update.Value = 100
 
