@@ -48,8 +48,9 @@ Public Class GlobalTests
 
     <Fact>
     Public Sub Change_Binary2_ReadsResponseBytes()
-        Response.Data = New Byte() {&H41, &H0, &H42, &H0, &H0, &H1, &H2C, &HC0, &H49, &HF, &HDB, &H40, &H9, &H21, &HFB, &H54, &H44, &H2D, &H18}
-        Response.Length = Response.Data.Length
+        Response.Data = New Byte(4160) {}
+        Dim Received As Byte() = {&H41, &H0, &H42, &H0, &H0, &H1, &H2C, &HC0, &H49, &HF, &HDB, &H40, &H9, &H21, &HFB, &H54, &H44, &H2D, &H18}
+        Received.CopyTo(Response.Data, 0)
         Assert.Equal("A" & vbNullChar & "B", Change_Binary2String(0, 3))
         Assert.Equal("", Change_Binary2String(0, 0))
         Assert.Equal(300, Change_Binary2Interger(3))

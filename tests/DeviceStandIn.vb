@@ -1,0 +1,108 @@
+Imports System.IO
+Imports System.Threading
+Imports Xunit
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the device stand-in (stubs/Device) and the program's main window against it, as the
+''' program joins them: frm_Main run by Application.Run on its own thread, its Load and connection
+''' monitor running there. Tests reach the window through OnUi.
+''' </summary>
+Public Class DeviceStandIn
+    Implements IDisposable
+
+    Private ReadOnly Device As Process
+    Private ReadOnly Lines As New List(Of String)
+    Public Main As frm_Main
+
+    Public Sub New()
+        Device = New Process()
+        Device.StartInfo = New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "C4000Device.exe") & """") With {
+            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}
+        AddHandler Device.OutputDataReceived, Sub(s, e)
+                                                  If e.Data IsNot Nothing Then SyncLock Lines : Lines.Add(e.Data) : End SyncLock
+                                              End Sub
+        Device.Start()
+        Device.BeginOutputReadLine()
+        WaitFor(Function() Log().Any(Function(l) l.StartsWith("plugged")), 10000)
+        Dim Shown As New ManualResetEvent(False)
+        Dim Ui As New Thread(Sub()
+                                 Main = New frm_Main
+                                 AddHandler Main.Shown, Sub() Shown.Set()
+                                 Application.Run(Main)
+                             End Sub) With {.IsBackground = True}
+        Ui.SetApartmentState(ApartmentState.STA)
+        Ui.Start()
+        Assert.True(Shown.WaitOne(20000), "main window did not open")
+    End Sub
+
+    ''' <summary>Runs Work on the window's thread and returns its result.</summary>
+    Public Function OnUi(Of T)(ByVal Work As Func(Of T)) As T
+        Return DirectCast(Main.Invoke(Work), T)
+    End Function
+
+    ''' <summary>Starts or stops the window's connection monitor.</summary>
+    Public Sub Monitor(ByVal Running As Boolean)
+        Main.Invoke(Sub() Main.IntervalTimer.Enabled = Running)
+    End Sub
+
+    ''' <summary>The commands and events the stand-in has logged so far.</summary>
+    Public Function Log() As String()
+        SyncLock Lines
+            Return Lines.ToArray()
+        End SyncLock
+    End Function
+
+    Public Sub ClearLog()
+        SyncLock Lines
+            Lines.Clear()
+        End SyncLock
+    End Sub
+
+    ''' <summary>Sends a control line to the stand-in and waits until it has taken it.</summary>
+    Public Sub Control(ByVal Line As String)
+        Device.StandardInput.WriteLine(Line)
+        Device.StandardInput.Flush()
+        Assert.True(WaitFor(Function() Log().Contains("control " & Line), 5000), "stand-in did not take " & Line)
+    End Sub
+
+    ''' <summary>Waits until Condition holds or Milliseconds pass.</summary>
+    Public Shared Function WaitFor(ByVal Condition As Func(Of Boolean), ByVal Milliseconds As Integer) As Boolean
+        Dim Watch As Stopwatch = Stopwatch.StartNew()
+        While Not Condition()
+            If Watch.ElapsedMilliseconds > Milliseconds Then Return False
+            Thread.Sleep(20)
+        End While
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Runs Action on the window's thread, closes each modal window that opens meanwhile once
+    ''' Inspect has seen it, and returns what Inspect returned for each.
+    ''' </summary>
+    Public Function CloseDialogs(ByVal Action As Action, ByVal Inspect As Func(Of Form, String)) As List(Of String)
+        Dim Seen As New List(Of String)
+        Dim Running As IAsyncResult = Main.BeginInvoke(Action)
+        Do
+            Thread.Sleep(200)
+            OnUi(Function()
+                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                         If f.Modal Then
+                             Seen.Add(Inspect(f))
+                             f.DialogResult = DialogResult.OK
+                         End If
+                     Next
+                     Return True
+                 End Function)
+        Loop Until Running.IsCompleted
+        Main.EndInvoke(Running)
+        Return Seen
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Monitor(False)
+        Device.StandardInput.Close()
+        If Not Device.WaitForExit(5000) Then Device.Kill()
+    End Sub
+End Class
