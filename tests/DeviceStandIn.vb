@@ -4,6 +4,12 @@ Imports Xunit
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
+''' <summary>The tests that run the program's main window against the device stand-in.</summary>
+<CollectionDefinition("Program")>
+Public Class ProgramCollection
+    Implements ICollectionFixture(Of DeviceStandIn)
+End Class
+
 ''' <summary>
 ''' Runs the device stand-in (stubs/Device) and the program's main window against it, as the
 ''' program joins them: frm_Main run by Application.Run on its own thread, its Load and connection
@@ -28,7 +34,7 @@ Public Class DeviceStandIn
         WaitFor(Function() Log().Any(Function(l) l.StartsWith("plugged")), 10000)
         Dim Shown As New ManualResetEvent(False)
         Dim Ui As New Thread(Sub()
-                                 Main = New frm_Main
+                                 Main = C4000_Utility.My.MyProject.Forms.frm_Main
                                  AddHandler Main.Shown, Sub() Shown.Set()
                                  Application.Run(Main)
                              End Sub) With {.IsBackground = True}
@@ -78,8 +84,9 @@ Public Class DeviceStandIn
     End Function
 
     ''' <summary>
-    ''' Runs Action on the window's thread, closes each modal window that opens meanwhile once
-    ''' Inspect has seen it, and returns what Inspect returned for each.
+    ''' Runs Action on the window's thread and hands each modal window that opens meanwhile to
+    ''' Inspect, every 200 ms until Inspect returns something: that is recorded, and the window is
+    ''' closed unless Inspect closed it. Returns what was recorded.
     ''' </summary>
     Public Function CloseDialogs(ByVal Action As Action, ByVal Inspect As Func(Of Form, String)) As List(Of String)
         Dim Seen As New List(Of String)
@@ -88,9 +95,10 @@ Public Class DeviceStandIn
             Thread.Sleep(200)
             OnUi(Function()
                      For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                         If f.Modal Then
-                             Seen.Add(Inspect(f))
-                             f.DialogResult = DialogResult.OK
+                         Dim Result As String = If(f.Modal, Inspect(f), Nothing)
+                         If Result IsNot Nothing Then
+                             Seen.Add(Result)
+                             If f.DialogResult = DialogResult.None Then f.DialogResult = DialogResult.OK
                          End If
                      Next
                      Return True

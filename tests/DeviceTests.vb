@@ -1,8 +1,8 @@
 Imports System.Reflection
 Imports Xunit
 
+<Collection("Program")>
 Public Class DeviceTests
-    Implements IClassFixture(Of DeviceStandIn)
 
     Private ReadOnly Stand As DeviceStandIn
     Private ReadOnly Main As frm_Main
