@@ -45,12 +45,17 @@ Public Class DeviceStandIn
 
     ''' <summary>Runs Work on the window's thread and returns its result.</summary>
     Public Function OnUi(Of T)(ByVal Work As Func(Of T)) As T
-        Return DirectCast(Main.Invoke(Work), T)
+        Dim Running As IAsyncResult = Main.BeginInvoke(Work)
+        Assert.True(Running.AsyncWaitHandle.WaitOne(120000), "the window's thread did not answer")
+        Return DirectCast(Main.EndInvoke(Running), T)
     End Function
 
     ''' <summary>Starts or stops the window's connection monitor.</summary>
     Public Sub Monitor(ByVal Running As Boolean)
-        Main.Invoke(Sub() Main.IntervalTimer.Enabled = Running)
+        OnUi(Function()
+                 Main.IntervalTimer.Enabled = Running
+                 Return Running
+             End Function)
     End Sub
 
     ''' <summary>The commands and events the stand-in has logged so far.</summary>
@@ -91,7 +96,9 @@ Public Class DeviceStandIn
     Public Function CloseDialogs(ByVal Action As Action, ByVal Inspect As Func(Of Form, String)) As List(Of String)
         Dim Seen As New List(Of String)
         Dim Running As IAsyncResult = Main.BeginInvoke(Action)
+        Dim Watch As Stopwatch = Stopwatch.StartNew()
         Do
+            Assert.True(Watch.ElapsedMilliseconds < 120000, "the dialogs did not end")
             Thread.Sleep(200)
             OnUi(Function()
                      For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
@@ -109,7 +116,6 @@ Public Class DeviceStandIn
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Monitor(False)
         Device.StandardInput.Close()
         If Not Device.WaitForExit(5000) Then Device.Kill()
     End Sub
