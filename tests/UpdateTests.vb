@@ -67,33 +67,44 @@ Public Class UpdateTests
     <Fact>
     Public Sub ProxySetting_IsWrittenToTheRegistryWithItsPasswordEncoded_AndReadBack()
         Dim Setting As MethodInfo = GetType(frm_Main).GetMethod("Ctr_AppSettingInfor", BindingFlags.NonPublic Or BindingFlags.Instance)
-        AppSettingInfor.ProxyCtr = New ProxyCtrInfor With {.Type = PROXY_TYPE.PROXY_SETTING, .Address = "proxy-1.local", .Port = "8080", .Name = "user", .Password = "secret"}
-        Stand.OnUi(Function() Setting.Invoke(Main, {FILE_CTR_FLAG.FILE_WRITE}))
-
-        Using Key As RegistryKey = Registry.CurrentUser.OpenSubKey(REGISTRY_64KEY_SETTING)
-            Dim Stored As Byte() = CType(Key.GetValue(REGISTRY_SETTING_PASSWORD), Byte())
-            Assert.NotEqual(Text.Encoding.UTF8.GetBytes("secret"), Stored)
-            Assert.Equal("secret", Main.PasswordCryptogram(Text.Encoding.UTF8.GetString(Stored)))
-        End Using
-
-        AppSettingInfor.ProxyCtr = New ProxyCtrInfor
+        ' The person's own setting is put back afterwards.
+        Dim Saved As New ProxyCtrInfor
         Stand.OnUi(Function() Setting.Invoke(Main, {FILE_CTR_FLAG.FILE_READ}))
-        With AppSettingInfor.ProxyCtr
-            Assert.Equal(PROXY_TYPE.PROXY_SETTING, .Type)
-            Assert.Equal({"proxy-1.local", "8080", "user", "secret"}, {.Address, .Port, .Name, .Password})
-        End With
+        Saved = AppSettingInfor.ProxyCtr
+        Try
+            AppSettingInfor.ProxyCtr = New ProxyCtrInfor With {.Type = PROXY_TYPE.PROXY_SETTING, .Address = "proxy-1.local", .Port = "8080", .Name = "user", .Password = "secret"}
+            Stand.OnUi(Function() Setting.Invoke(Main, {FILE_CTR_FLAG.FILE_WRITE}))
+
+            Using Key As RegistryKey = Registry.CurrentUser.OpenSubKey(REGISTRY_64KEY_SETTING)
+                Dim Stored As Byte() = CType(Key.GetValue(REGISTRY_SETTING_PASSWORD), Byte())
+                Assert.NotEqual(Text.Encoding.UTF8.GetBytes("secret"), Stored)
+                Assert.Equal("secret", Main.PasswordCryptogram(Text.Encoding.UTF8.GetString(Stored)))
+            End Using
+
+            AppSettingInfor.ProxyCtr = New ProxyCtrInfor
+            Stand.OnUi(Function() Setting.Invoke(Main, {FILE_CTR_FLAG.FILE_READ}))
+            With AppSettingInfor.ProxyCtr
+                Assert.Equal(PROXY_TYPE.PROXY_SETTING, .Type)
+                Assert.Equal({"proxy-1.local", "8080", "user", "secret"}, {.Address, .Port, .Name, .Password})
+            End With
+        Finally
+            AppSettingInfor.ProxyCtr = Saved
+            Stand.OnUi(Function() Setting.Invoke(Main, {FILE_CTR_FLAG.FILE_WRITE}))
+        End Try
     End Sub
 
+    ''' <summary>Opens step 2 and returns its message, whether Next is enabled and the titles of the message boxes it showed.</summary>
     Private Function Update2Shows() As String
+        Dim Result As String = ""
         Dim Shown = Stand.CloseDialogs(
             Sub()
                 Using f As New frm_Update2
                     f.Show()
-                    Stand.Main.Tag = f.Label1.Text & "|" & f.Button_Next.Enabled
+                    Result = f.Label1.Text & "|" & f.Button_Next.Enabled
                 End Using
             End Sub,
             Function(f) f.Text)
-        Return CStr(Stand.OnUi(Function() Main.Tag)) & "|" & String.Join("|", Shown)
+        Return Result & "|" & String.Join("|", Shown)
     End Function
 
     <Fact>

@@ -43,7 +43,7 @@ Namespace System.Management
 
     Public Class ManagementObjectSearcher
         ''' <summary>The folder in which device stand-ins announce their ports.</summary>
-        Public Shared ReadOnly AnnounceFolder As String = Path.Combine(Path.GetTempPath(), "c4000-usb")
+        Private Shared ReadOnly AnnounceFolder As String = Path.Combine(Path.GetTempPath(), "c4000-usb")
 
         Public Property Query As New ObjectQuery
 
