@@ -116,7 +116,11 @@ Public Class DeviceStandIn
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Device.StandardInput.Close()
-        If Not Device.WaitForExit(5000) Then Device.Kill()
+        Try
+            Monitor(False)
+        Finally
+            Device.StandardInput.Close()
+            If Not Device.WaitForExit(5000) Then Device.Kill()
+        End Try
     End Sub
 End Class
