@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Threading
-Imports Xunit
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 

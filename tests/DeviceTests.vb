@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports Xunit
 
 <Collection("Program")>
 Public Class DeviceTests

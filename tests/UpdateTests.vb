@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Reflection
 Imports Microsoft.Win32
-Imports Xunit
 Imports Res = C4000_Utility.My.Resources.MyResources
 
 <Collection("Program")>
@@ -68,9 +67,8 @@ Public Class UpdateTests
     Public Sub ProxySetting_IsWrittenToTheRegistryWithItsPasswordEncoded_AndReadBack()
         Dim Setting As MethodInfo = GetType(frm_Main).GetMethod("Ctr_AppSettingInfor", BindingFlags.NonPublic Or BindingFlags.Instance)
         ' The person's own setting is put back afterwards.
-        Dim Saved As New ProxyCtrInfor
         Stand.OnUi(Function() Setting.Invoke(Main, {FILE_CTR_FLAG.FILE_READ}))
-        Saved = AppSettingInfor.ProxyCtr
+        Dim Saved As ProxyCtrInfor = AppSettingInfor.ProxyCtr
         Try
             AppSettingInfor.ProxyCtr = New ProxyCtrInfor With {.Type = PROXY_TYPE.PROXY_SETTING, .Address = "proxy-1.local", .Port = "8080", .Name = "user", .Password = "secret"}
             Stand.OnUi(Function() Setting.Invoke(Main, {FILE_CTR_FLAG.FILE_WRITE}))

@@ -28,7 +28,7 @@ Module Device
         Public revents As Short
     End Structure
 
-    <DllImport("libc", SetLastError:=True)> Private Function posix_openpt(ByVal flags As Integer) As Integer
+    <DllImport("libc")> Private Function posix_openpt(ByVal flags As Integer) As Integer
     End Function
     <DllImport("libc")> Private Function grantpt(ByVal fd As Integer) As Integer
     End Function
