@@ -63,14 +63,22 @@ Public Class DeviceTests
 
     <Fact>
     Public Sub Information_ShowsTheDevicesValues()
+        Stand.Control("reply SAr 1")
+        Stand.Control("reply FTr 0")
         Stand.ClearLog()
-        Dim Shown = Stand.CloseDialogs(
-            Sub() Main.Button_Infor.PerformClick(),
-            Function(f)
-                Dim Info = DirectCast(f, frm_ModelInformation)
-                Return Info.Label_ModelValue.Text & "|" & Info.Label_DestinationValue.Text & "|" & Info.Label_FTCDValue.Text
-            End Function)
-        Assert.Equal({"C-4000|MC-U500 C4000 USA|Enabled"}, Shown)
+        Dim Shown As List(Of String)
+        Try
+            Shown = Stand.CloseDialogs(
+                Sub() Main.Button_Infor.PerformClick(),
+                Function(f)
+                    Dim Info = DirectCast(f, frm_ModelInformation)
+                    Return Info.Label_ModelValue.Text & "|" & Info.Label_DestinationValue.Text & "|" & Info.Label_FTCDValue.Text
+                End Function)
+        Finally
+            Stand.Control("reply SAr 4")
+            Stand.Control("reply FTr 1")
+        End Try
+        Assert.Equal({"C-4000|MC-U200 EU|Disabled"}, Shown)
         Dim Sent = Stand.Log().SkipWhile(Function(l) l <> "RT1").Take(5)
         Assert.Equal({"RT1", "MN", "SAr", "FTr", "RT0"}, Sent)
     End Sub

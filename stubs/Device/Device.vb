@@ -6,6 +6,7 @@
 '   status XX   set the status bits (hexadecimal, e.g. 40 idle, 01 busy, 08 warning, 10 error)
 '   boot        enter boot mode          normal    leave boot mode
 '   nak XX [C]  answer the next command (the next C, if given) with a NAK whose code is XX
+'   reply C D.. answer the command C with the data D.. from then on (e.g. reply SAr 2, reply FV 01 BOOT 10 USER 06 FONT)
 '   short       answer the next command with a 1-byte acknowledgement
 '   silent      do not answer the next command
 '   unplug      disconnect               plug      connect again
@@ -56,6 +57,7 @@ Module Device
     Private NakCode As Byte
     Private NakFor As String = ""                ' the command that the NAK waits for, or "" for any
     Private DownloadBusyPolls As Integer = 0     ' DR polls that still answer busy
+    Private ReadOnly Replies As New Dictionary(Of String, String) From {{"MN", "C-4000"}, {"SAr", "4"}, {"FTr", "1"}, {"FV", "01 BOOT 10 USER 05 FONT"}}
     Private ReadOnly AnnounceFile As String = Path.Combine(Path.GetTempPath(), "c4000-usb", Process.GetCurrentProcess().Id.ToString())
 
     Sub Main()
@@ -81,6 +83,7 @@ Module Device
                 Case "normal" : BootMode = False
                 Case "nak" : NextAnswer = "nak" : NakCode = Convert.ToByte(Word(1), 16) : NakFor = If(Word.Length > 2, Word(2), "")
                 Case "short", "silent" : NextAnswer = Word(0)
+                Case "reply" : Replies(Word(1)) = String.Join(" ", Word.Skip(2))
                 Case "unplug" : Unplug()
                 Case "plug" : If Master < 0 Then Plug()
                 Case "" : Return
@@ -183,10 +186,6 @@ Module Device
             Case "RT0"
                 Status = Status And Not CByte(&H2)
                 If Not BootMode Then Data = "0"
-            Case "MN" : Data = "C-4000"
-            Case "SAr" : Data = "4"
-            Case "FTr" : Data = "1"
-            Case "FV" : Data = "01 BOOT 10 USER 05 FONT"
             Case "DV" : BootMode = True
             Case "DEN", "DD" : DownloadBusyPolls = 2 : Data = Chr(&H41)
             Case "DR"
@@ -196,6 +195,7 @@ Module Device
             Case Else
                 If Name = "DA" OrElse Name = "DP" Then Data = Chr(&H40)
         End Select
+        If Replies.ContainsKey(Command) Then Data = Replies(Command)
 
         Reply.AddRange({&H6, &H0})
         Reply.AddRange({&H2, CByte(Data.Length), Status, &H0, &H0})
