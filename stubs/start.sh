@@ -16,7 +16,7 @@ dotnet build src -v q -nologo
 dotnet build stubs/Device -v q -nologo
 dotnet build stubs/Installer -v q -nologo
 gcc -shared -fPIC -o stubs/serialshim.so stubs/serialshim.c -ldl
-cp "$(readlink -f "$(command -v mono)")" "$RUN/C4000Utility"
+cp -f "$(readlink -f "$(command -v mono)")" "$RUN/C4000Utility"
 
 : > "$RUN/device-control"
 tail -f "$RUN/device-control" | mono stubs/Device/bin/Debug/net48/C4000Device.exe > "$RUN/device.log" &
