@@ -22,12 +22,15 @@ Public Class UpdateServerStandIn
         Dim Here As String = AppDomain.CurrentDomain.BaseDirectory
         Dim Serve As String = Path.GetFullPath(Path.Combine(Here, "..", "..", "..", "..", "stubs", "UpdateServer", "serve.sh"))
         Server = Process.Start(New ProcessStartInfo("bash", String.Format("""{0}"" ""{1}"" {2} ""{3}""", Serve, Folder, Port, Path.Combine(Here, "C4000Installer.exe"))) With {.UseShellExecute = False})
+        ' Waits for the port to listen (serve.sh lays out the files first). Mono's HttpWebRequest can
+        ' hang for good on a request that follows a refused one, so no HTTP request probes it.
         DeviceStandIn.WaitFor(Function()
                                   Try
-                                      Using Client As New WebClient()
-                                          Return Client.DownloadString(Url & "/SoftwareUpdate/C4000/UpdateInformation.txt") <> ""
+                                      Using Client As New TcpClient()
+                                          Client.Connect(IPAddress.Loopback, Port)
+                                          Return True
                                       End Using
-                                  Catch ex As WebException
+                                  Catch ex As SocketException
                                       Return False
                                   End Try
                               End Function, 10000)
