@@ -22,8 +22,8 @@ Public Class UpdateServerStandIn
         Dim Here As String = AppDomain.CurrentDomain.BaseDirectory
         Dim Serve As String = Path.GetFullPath(Path.Combine(Here, "..", "..", "..", "..", "stubs", "UpdateServer", "serve.sh"))
         Server = Process.Start(New ProcessStartInfo("bash", String.Format("""{0}"" ""{1}"" {2} ""{3}""", Serve, Folder, Port, Path.Combine(Here, "C4000Installer.exe"))) With {.UseShellExecute = False})
-        ' Waits for the port to listen (serve.sh lays out the files first). Mono's HttpWebRequest can
-        ' hang for good on a request that follows a refused one, so no HTTP request probes it.
+        ' Waits for the port to listen (serve.sh lays out the files first). An HTTP probe here hung
+        ' for good now and then under Mono (likely the request after a refused one), so TCP it is.
         DeviceStandIn.WaitFor(Function()
                                   Try
                                       Using Client As New TcpClient()
