@@ -201,6 +201,8 @@ Module C4000Comm
 
             End Try
         Next
+        collection.Dispose()
+        query.Dispose()
 
         '一致したポートを返す
         Return ret

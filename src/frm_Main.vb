@@ -519,6 +519,7 @@ Partial Public Class frm_Main
                         Dim Update1_rst As System.Windows.Forms.DialogResult = Update1Form.ShowDialog()
                         Select Case Update1_rst
                             Case DialogResult.Cancel
+                                Update1Form.Dispose()
                                 GoTo CancelExit
                             Case DialogResult.Yes
                                 idx += 1
@@ -531,6 +532,7 @@ Partial Public Class frm_Main
                         Dim Update2_rst As System.Windows.Forms.DialogResult = Update2Form.ShowDialog()
                         Select Case Update2_rst
                             Case DialogResult.Cancel
+                                Update2Form.Dispose()
                                 GoTo CancelExit
                             Case DialogResult.Yes
                                 idx += 1
@@ -543,6 +545,7 @@ Partial Public Class frm_Main
                         Dim Update3_rst As System.Windows.Forms.DialogResult = Update3Form.ShowDialog()
                         Select Case Update3_rst
                             Case DialogResult.Cancel
+                                Update3Form.Dispose()
                                 GoTo CancelExit
                             Case DialogResult.Yes
                                 idx += 1

@@ -304,12 +304,12 @@ Public Class frm_ProxySetting
         End If
         beforePortTextChanged = Text_Port.Text
 
-        ' Here OK needs a port that Check_ProxyPort accepts and a non-empty address. Other proxy
-        ' types always enable OK.
+        ' Here OK needs a port that Check_ProxyPort accepts and an address that Check_ProxyAddress
+        ' accepts. Other proxy types always enable OK.
         If Combo_ProxyType.SelectedIndex = 2 Then
             If -1 = Check_ProxyPort(Text_Port.Text) Then
                 flag = False
-            ElseIf Text_Address.Text = "" Then
+            ElseIf Not Check_ProxyAddress(Text_Address.Text) Then
                 flag = False
             Else
                 flag = True

@@ -19,10 +19,9 @@ Public Class frm_Update3
             '* Display Version of Firmware
             '**************************************************
             Label_FWNowVer.Text = .BeforeVersion
-            ' The first two characters of the new firmware version are shown as "**". AfterVersion
-            ' must therefore have at least two characters, or Substring throws here. Example:
-            ' "1.23" displays as "**23".
-            Label_FWNeoVer.Text = "**" + .AfterVersion.Substring(2)
+            ' The first two characters of the new firmware version are shown as "**", and an empty
+            ' version stays empty. Example: "1.23" displays as "**23".
+            Label_FWNeoVer.Text = IIf(.AfterVersion = "", "", "**" + Mid(.AfterVersion, 3))
 
             '**************************************************
             '* Enable of Firmware Checkbox
@@ -164,6 +163,7 @@ Public Class frm_Update3
                     '* A string that is removed a number and an alphabet besides
                     '* version information of Neo
                     '************************************************************
+                    exsit = False
                     _NeoVersion = .AfterVersion.Replace(".", "")
                     _StrFind = _NeoVersion.IndexOf("-")
                     If _StrFind > 0 Then

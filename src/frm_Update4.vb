@@ -558,6 +558,7 @@ Public Class frm_Update4
                 Next
             Catch myException As Exception
                 MessageBox.Show(Err.Description, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                ReqResult = False
             End Try
 
 

@@ -322,7 +322,7 @@ Public Module mdl_Global
         For Ctr = 0 To 3
             ' Shifting the running value up one byte before each add makes the first byte read the
             ' most significant.
-            LongData = LongData * &H100
+            LongData = LongData << 8
             LongData += Response.Data(Start + Ctr)
         Next
 

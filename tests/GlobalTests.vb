@@ -53,6 +53,7 @@ Public Class GlobalTests
         Assert.Equal("A" & vbNullChar & "B", Change_Binary2String(0, 3))
         Assert.Equal("", Change_Binary2String(0, 0))
         Assert.Equal(300, Change_Binary2Interger(3))
+        Assert.Equal(&HC0490FDB, Change_Binary2Interger(7))
         Assert.Equal(-3.1415927F, Change_Binary2Single(7))
         Assert.Equal(3.141592653589793, Change_Binary2Double(11))
     End Sub

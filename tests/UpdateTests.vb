@@ -46,6 +46,10 @@ Public Class UpdateTests
                            Assert.Equal("proxy-1.local", f.Text_Address.Text)
                            f.Text_Address.Text = ""
                            Assert.False(f.Button_OK.Enabled)
+                           f.Text_Address.Text = "proxy-"
+                           f.Text_Port.Text = "80"
+                           Assert.False(f.Button_OK.Enabled)
+                           f.Text_Port.Text = "8080"
                            f.Combo_ProxyType.SelectedIndex = PROXY_TYPE.PROXY_OFF
                            Assert.True(f.Button_OK.Enabled)
                            Assert.False(f.Text_Address.Enabled)
@@ -157,9 +161,10 @@ Public Class UpdateTests
                            Assert.False(f.Button_Next.Enabled)
                            Assert.Equal(UPDATE_INF.UPDATE_FALSE, UpdateInfor(UPDATE_ITEM.ITEM_FIRMWARE).UpdateReq)
                        End Using
-                       SetVersions(UPDATE_ITEM.ITEM_FIRMWARE, "01-10-06", "01-10-06")
+                       SetVersions(UPDATE_ITEM.ITEM_FIRMWARE, "01-10-06", "")
                        Using f As New frm_Update3
                            f.Show()
+                           Assert.Equal("", f.Label_FWNeoVer.Text)
                            Assert.Equal(Res.ReString_UpdateMsg2, f.Label_Message.Text)
                            Assert.Equal("OK", f.Button_Cancel.Text)
                            Assert.False(f.Button_Next.Enabled)
@@ -202,6 +207,27 @@ Public Class UpdateTests
         Assert.Equal({"RT1", "MN", "FV", "DV", "DEN"}.Concat(Records).Concat({"DD", "DN", "unplugged"}), Sent.Take(Sent.Length - 1))
         Assert.StartsWith("plugged", Sent.Last())
         Assert.Equal("RT0", Stand.Log().Last())
+
+        ' A line that does not convert stops the write as a failure: no DD, no restart.
+        Stand.Monitor(False)
+        File.WriteAllText(Path.Combine(Server.Folder, "Malformed.txt"), "UA00010000" & vbCrLf & "UPZZ" & vbCrLf)
+        With UpdateInfor(UPDATE_ITEM.ITEM_FIRMWARE)
+            .UpdateFileName = Server.Url & "/Malformed.txt"
+            .FileSize = 18
+        End With
+        Stand.ClearLog()
+        Dim Message As String = ""
+        Dim Errors = Stand.CloseDialogs(Sub()
+                                            Using f As New frm_Update4
+                                                f.Show()
+                                                Message = f.Label_UpdateMsg.Text
+                                            End Using
+                                        End Sub, Function(f) f.Text)
+        Stand.Control("normal")
+        Stand.Monitor(True)
+        Assert.Equal(Res.ReString_UpdateMsg19, Message)
+        Assert.Single(Errors)
+        Assert.Equal({"DV", "DEN", "DA 00010000"}, Stand.Log().Where(Function(l) l.StartsWith("D") AndAlso l <> "DR"))
     End Sub
 
     <Fact>

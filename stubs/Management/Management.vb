@@ -28,7 +28,7 @@ Namespace System.Management
     End Class
 
     Public Class ManagementObjectCollection
-        Implements IEnumerable
+        Implements IEnumerable, IDisposable
 
         Private ReadOnly Objects As List(Of ManagementObject)
 
@@ -39,9 +39,14 @@ Namespace System.Management
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return Objects.GetEnumerator()
         End Function
+
+        ''' <summary>The listed objects hold nothing to release.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     Public Class ManagementObjectSearcher
+        Inherits ComponentModel.Component
         ''' <summary>The folder in which device stand-ins announce their ports.</summary>
         Private Shared ReadOnly AnnounceFolder As String = Path.Combine(Path.GetTempPath(), "c4000-usb")
 
