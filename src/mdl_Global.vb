@@ -354,7 +354,7 @@ Public Module mdl_Global
         Dim SingleBuff(4) As Byte
 
         '　---変数の初期化---
-        Data = CSng(0)
+        Data = 0
 
         '　---4Byte登録---
         For Ctr = 3 To 0 Step -1
@@ -394,7 +394,7 @@ Public Module mdl_Global
         Dim DoubleBuff(8) As Byte
 
         '　---変数の初期化---
-        Data = CDbl(0)
+        Data = 0
 
         '　---8Byte登録---
         For Ctr = 7 To 0 Step -1
@@ -667,9 +667,7 @@ Public Module mdl_Global
         ' -1 without an exception.
         If IsNumeric(ProxyPortString) And _
            Integer.TryParse(ProxyPortString, PortNo) Then
-            ' Parse repeats the conversion TryParse already did, so it cannot throw here and
-            ' returns the same value as PortNo.
-            ReturnCode = Integer.Parse(ProxyPortString)
+            ReturnCode = PortNo
 
             ' ポート番号チェック
             If ReturnCode < PROXY_PORTNUMBER_MIN Or _
