@@ -14,14 +14,11 @@ Public Class frm_ProxySetting
     ''' フォームが表示された時に走る処理
     ''' </summary>
     Private Sub frm_ProxySetting_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
-        Dim flag As Boolean
-        flag = True
-        If Combo_ProxyType.SelectedIndex <> 2 Then
-            Button_OK.Enabled = flag
+        If Combo_ProxyType.SelectedIndex <> PROXY_TYPE.PROXY_SETTING Then
+            Button_OK.Enabled = True
         Else
             ' And does not short-circuit, so both checks always run.
-            flag = Check_ProxyAddress(Text_Address.Text) And (-1 <> Check_ProxyPort(Text_Port.Text))
-            Button_OK.Enabled = flag
+            Button_OK.Enabled = Check_ProxyAddress(Text_Address.Text) And (PROXY_PORT_ERR_CODE <> Check_ProxyPort(Text_Port.Text))
         End If
     End Sub
 
@@ -30,7 +27,7 @@ Public Class frm_ProxySetting
     ''' </summary>
     Private Sub Button_OK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_OK.Click
         ' Type stores the combo index, so the order of the combo items must match how
-        ' ProxyCtr.Type is read. All fields are saved even when the type is not 2.
+        ' ProxyCtr.Type is read. All fields are saved even when the type is not PROXY_SETTING.
         With AppSettingInfor.ProxyCtr
             .Type = Combo_ProxyType.SelectedIndex
             .Address = Text_Address.Text
@@ -44,26 +41,26 @@ Public Class frm_ProxySetting
     ''' プロキシタイプのコンボボックスが変更された時に走る処理
     ''' </summary>
     Private Sub Combo_ProxyType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Combo_ProxyType.SelectedIndexChanged
-        ' Only index 2 enables the address, port, user name and password fields.
-        Label1.Enabled = IIf(Combo_ProxyType.SelectedIndex = 2, True, False)
-        Label2.Enabled = IIf(Combo_ProxyType.SelectedIndex = 2, True, False)
-        Label3.Enabled = IIf(Combo_ProxyType.SelectedIndex = 2, True, False)
-        Label4.Enabled = IIf(Combo_ProxyType.SelectedIndex = 2, True, False)
-        Text_Address.Enabled = IIf(Combo_ProxyType.SelectedIndex = 2, True, False)
+        ' Only PROXY_SETTING enables the address, port, user name and password fields.
+        Label1.Enabled = (Combo_ProxyType.SelectedIndex = PROXY_TYPE.PROXY_SETTING)
+        Label2.Enabled = (Combo_ProxyType.SelectedIndex = PROXY_TYPE.PROXY_SETTING)
+        Label3.Enabled = (Combo_ProxyType.SelectedIndex = PROXY_TYPE.PROXY_SETTING)
+        Label4.Enabled = (Combo_ProxyType.SelectedIndex = PROXY_TYPE.PROXY_SETTING)
+        Text_Address.Enabled = (Combo_ProxyType.SelectedIndex = PROXY_TYPE.PROXY_SETTING)
         ' This is the same back colour the designer gives the enabled fields, so switching types
         ' restores their original look.
-        Text_Address.BackColor = IIf(Combo_ProxyType.SelectedIndex = 2, Color.FromArgb(255, 255, 192), System.Drawing.SystemColors.Control)
-        Text_Port.Enabled = IIf(Combo_ProxyType.SelectedIndex = 2, True, False)
-        Text_Port.BackColor = IIf(Combo_ProxyType.SelectedIndex = 2, Color.FromArgb(255, 255, 192), System.Drawing.SystemColors.Control)
-        Text_UserName.Enabled = IIf(Combo_ProxyType.SelectedIndex = 2, True, False)
-        Text_UserName.BackColor = IIf(Combo_ProxyType.SelectedIndex = 2, Color.FromArgb(255, 255, 192), System.Drawing.SystemColors.Control)
-        Text_Password.Enabled = IIf(Combo_ProxyType.SelectedIndex = 2, True, False)
-        Text_Password.BackColor = IIf(Combo_ProxyType.SelectedIndex = 2, Color.FromArgb(255, 255, 192), System.Drawing.SystemColors.Control)
+        Text_Address.BackColor = IIf(Combo_ProxyType.SelectedIndex = PROXY_TYPE.PROXY_SETTING, Color.FromArgb(255, 255, 192), System.Drawing.SystemColors.Control)
+        Text_Port.Enabled = (Combo_ProxyType.SelectedIndex = PROXY_TYPE.PROXY_SETTING)
+        Text_Port.BackColor = IIf(Combo_ProxyType.SelectedIndex = PROXY_TYPE.PROXY_SETTING, Color.FromArgb(255, 255, 192), System.Drawing.SystemColors.Control)
+        Text_UserName.Enabled = (Combo_ProxyType.SelectedIndex = PROXY_TYPE.PROXY_SETTING)
+        Text_UserName.BackColor = IIf(Combo_ProxyType.SelectedIndex = PROXY_TYPE.PROXY_SETTING, Color.FromArgb(255, 255, 192), System.Drawing.SystemColors.Control)
+        Text_Password.Enabled = (Combo_ProxyType.SelectedIndex = PROXY_TYPE.PROXY_SETTING)
+        Text_Password.BackColor = IIf(Combo_ProxyType.SelectedIndex = PROXY_TYPE.PROXY_SETTING, Color.FromArgb(255, 255, 192), System.Drawing.SystemColors.Control)
 
-        If Combo_ProxyType.SelectedIndex <> 2 Then
+        If Combo_ProxyType.SelectedIndex <> PROXY_TYPE.PROXY_SETTING Then
             Button_OK.Enabled = True
         Else
-            Button_OK.Enabled = Check_ProxyAddress(Text_Address.Text) And (-1 <> Check_ProxyPort(Text_Port.Text))
+            Button_OK.Enabled = Check_ProxyAddress(Text_Address.Text) And (PROXY_PORT_ERR_CODE <> Check_ProxyPort(Text_Port.Text))
         End If
     End Sub
 
@@ -174,9 +171,9 @@ Public Class frm_ProxySetting
            Text_Address.Text.Contains("_") Or _
            Text_Address.Text.Contains(",") Or _
            Text_Address.Text.Contains("/") Then
-            ' Invalid text is reverted only for proxy type 2. For other types it is kept and
+            ' Invalid text is reverted only for PROXY_SETTING. For other types it is kept and
             ' becomes the new baseline.
-            If Me.Combo_ProxyType.SelectedIndex = 2 Then
+            If Me.Combo_ProxyType.SelectedIndex = PROXY_TYPE.PROXY_SETTING Then
                 Text_Address.Text = beforeAddressTextChanged
             End If
         End If
@@ -184,10 +181,10 @@ Public Class frm_ProxySetting
         ' accepted text.
         beforeAddressTextChanged = Text_Address.Text
 
-        If Combo_ProxyType.SelectedIndex <> 2 Then
+        If Combo_ProxyType.SelectedIndex <> PROXY_TYPE.PROXY_SETTING Then
             Button_OK.Enabled = True
         Else
-            Button_OK.Enabled = Check_ProxyAddress(Text_Address.Text) And (-1 <> Check_ProxyPort(Text_Port.Text))
+            Button_OK.Enabled = Check_ProxyAddress(Text_Address.Text) And (PROXY_PORT_ERR_CODE <> Check_ProxyPort(Text_Port.Text))
         End If
 
     End Sub
@@ -222,10 +219,8 @@ Public Class frm_ProxySetting
                 If Clipboard.GetText.Length > 6 Then
                     e.KeyChar = ""
                 Else
-                    Dim str As String
-                    str = Clipboard.GetText
                     Dim port As Integer = 0
-                    If Integer.TryParse(str, port) Then
+                    If Integer.TryParse(Clipboard.GetText, port) Then
                         ' Integer.TryParse accepts a leading sign, so signs are rejected
                         ' explicitly to keep the port digits-only.
                         If Clipboard.GetText.Contains("+") Or _
@@ -285,7 +280,7 @@ Public Class frm_ProxySetting
         If Text_Port.Text.Length > 0 Then
             ' Non-numeric or double-byte text is reverted to the value from before the change.
             If Not isOneByteChar(Text_Port.Text) Or Not Integer.TryParse(Text_Port.Text, port) Then
-                If Me.Combo_ProxyType.SelectedIndex = 2 Then
+                If Me.Combo_ProxyType.SelectedIndex = PROXY_TYPE.PROXY_SETTING Then
                     Text_Port.Text = beforePortTextChanged
                 End If
             End If
@@ -298,7 +293,7 @@ Public Class frm_ProxySetting
             End If
         End If
         If Text_Port.Text.Length > 6 Then
-            If Me.Combo_ProxyType.SelectedIndex = 2 Then
+            If Me.Combo_ProxyType.SelectedIndex = PROXY_TYPE.PROXY_SETTING Then
                 Text_Port.Text = beforePortTextChanged
             End If
         End If
@@ -306,8 +301,8 @@ Public Class frm_ProxySetting
 
         ' Here OK needs a port that Check_ProxyPort accepts and an address that Check_ProxyAddress
         ' accepts. Other proxy types always enable OK.
-        If Combo_ProxyType.SelectedIndex = 2 Then
-            If -1 = Check_ProxyPort(Text_Port.Text) Then
+        If Combo_ProxyType.SelectedIndex = PROXY_TYPE.PROXY_SETTING Then
+            If PROXY_PORT_ERR_CODE = Check_ProxyPort(Text_Port.Text) Then
                 flag = False
             ElseIf Not Check_ProxyAddress(Text_Address.Text) Then
                 flag = False
