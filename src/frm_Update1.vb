@@ -5,7 +5,7 @@ Public Class frm_Update1
         ' Firmware version is two characters each from positions 0, 8 and 16, e.g. "01-02-03", so
         ' the reply needs 18 or more characters once nulls are removed. If the command fails, the
         ' previous BeforeVersion is shown.
-        With UpdateInfor(0)
+        With UpdateInfor(UPDATE_ITEM.ITEM_FIRMWARE)
             '-- バージョン情報を取得 --
             If USBCtr.CommandCtr_String("FV", Response, Class_USBCtr.ERROR_TYPE.ERR_CHECK, Class_USBCtr.CMD_TYPE.CMD_NORMAL) = 0 Then
                 '-- ヌル文字削除 --
@@ -21,7 +21,7 @@ Public Class frm_Update1
             Label_VerFW.Text = .BeforeVersion
         End With
 
-        With UpdateInfor(2)
+        With UpdateInfor(UPDATE_ITEM.ITEM_C4000MANUAL)
             '-- 更新要否初期化 --
             .Update = UPDATE_INF.UPDATE_FALSE
             .UpdateReq = UPDATE_INF.UPDATE_FALSE
@@ -38,7 +38,7 @@ Public Class frm_Update1
             End If
         End With
 
-        With UpdateInfor(1)
+        With UpdateInfor(UPDATE_ITEM.ITEM_UTILITY)
             '-- 更新要否初期化 --
             .Update = UPDATE_INF.UPDATE_FALSE
             .UpdateReq = UPDATE_INF.UPDATE_FALSE

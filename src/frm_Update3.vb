@@ -2,15 +2,10 @@ Option Compare Text
 
 Public Class frm_Update3
 
-    ''' <summary>
-    ''' Each block reads UpdateInfor by a fixed index, while UpdateCheck writes
-    ''' UpdateInfor(UpdateModule). So ITEM_FIRMWARE, ITEM_UTILITY and ITEM_C4000MANUAL must index
-    ''' entries 0, 1 and 2.
-    ''' </summary>
     Private Sub frm_Update3_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         '********** Check FW **********
-        With UpdateInfor(0)
+        With UpdateInfor(UPDATE_ITEM.ITEM_FIRMWARE)
             '**************************************************
             '* Check Local Version(UpdateCheck) of Firmware
             '**************************************************
@@ -26,15 +21,15 @@ Public Class frm_Update3
             '**************************************************
             '* Enable of Firmware Checkbox
             '**************************************************
-            Check_FW.Enabled = IIf(.Update = UPDATE_INF.UPDATE_FALSE, False, True)
+            Check_FW.Enabled = (.Update <> UPDATE_INF.UPDATE_FALSE)
             ' Changing Checked raises CheckedChanged, which rewrites UpdateReq for all three items
             ' and sets Button_Next.
-            Check_FW.Checked = IIf(.Update = UPDATE_INF.UPDATE_FALSE, False, True)
+            Check_FW.Checked = (.Update <> UPDATE_INF.UPDATE_FALSE)
 
         End With
 
         '********** Check Manual **********
-        With UpdateInfor(2)
+        With UpdateInfor(UPDATE_ITEM.ITEM_C4000MANUAL)
             '**************************************************
             '* Set C4000 Manual Name
             '**************************************************
@@ -52,13 +47,13 @@ Public Class frm_Update3
             '**************************************************
             '* Enable of C4000 Manual Checkbox
             '**************************************************
-            Check_Manual.Enabled = IIf(.Update = UPDATE_INF.UPDATE_FALSE, False, True)
-            Check_Manual.Checked = IIf(.Update = UPDATE_INF.UPDATE_FALSE, False, True)
+            Check_Manual.Enabled = (.Update <> UPDATE_INF.UPDATE_FALSE)
+            Check_Manual.Checked = (.Update <> UPDATE_INF.UPDATE_FALSE)
 
         End With
 
         '********** Check Utility **********
-        With UpdateInfor(1)
+        With UpdateInfor(UPDATE_ITEM.ITEM_UTILITY)
             '**************************************************
             '* Set C4000 Utility Name
             '**************************************************
@@ -77,8 +72,8 @@ Public Class frm_Update3
             '**************************************************
             '* Enable of Utility Checkbox
             '**************************************************
-            Check_Utility.Enabled = IIf(.Update = UPDATE_INF.UPDATE_FALSE, False, True)
-            Check_Utility.Checked = IIf(.Update = UPDATE_INF.UPDATE_FALSE, False, True)
+            Check_Utility.Enabled = (.Update <> UPDATE_INF.UPDATE_FALSE)
+            Check_Utility.Checked = (.Update <> UPDATE_INF.UPDATE_FALSE)
         End With
 
 
@@ -97,14 +92,14 @@ Public Class frm_Update3
     ''' One handler serves all three boxes, so every request is rewritten from the current box
     ''' states, whichever box raised the event.
     ''' </summary>
-    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Check_Manual.CheckedChanged, Check_Utility.CheckedChanged, Check_FW.CheckedChanged
+    Private Sub Check_Item_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Check_Manual.CheckedChanged, Check_Utility.CheckedChanged, Check_FW.CheckedChanged
         '************************************************************
         '* According to "Check_FW" state, Check_Manual" state and "Check_Utility"
         '* state is updated
         '************************************************************
-        UpdateInfor(0).UpdateReq = IIf(Check_FW.Checked, UPDATE_INF.UPDATE_TRUE, UPDATE_INF.UPDATE_FALSE)
-        UpdateInfor(2).UpdateReq = IIf(Check_Manual.Checked, UPDATE_INF.UPDATE_TRUE, UPDATE_INF.UPDATE_FALSE)
-        UpdateInfor(1).UpdateReq = IIf(Check_Utility.Checked, UPDATE_INF.UPDATE_TRUE, UPDATE_INF.UPDATE_FALSE)
+        UpdateInfor(UPDATE_ITEM.ITEM_FIRMWARE).UpdateReq = IIf(Check_FW.Checked, UPDATE_INF.UPDATE_TRUE, UPDATE_INF.UPDATE_FALSE)
+        UpdateInfor(UPDATE_ITEM.ITEM_C4000MANUAL).UpdateReq = IIf(Check_Manual.Checked, UPDATE_INF.UPDATE_TRUE, UPDATE_INF.UPDATE_FALSE)
+        UpdateInfor(UPDATE_ITEM.ITEM_UTILITY).UpdateReq = IIf(Check_Utility.Checked, UPDATE_INF.UPDATE_TRUE, UPDATE_INF.UPDATE_FALSE)
 
         ' Button_Next closes with DialogResult.Yes, so it stays disabled while nothing is
         ' selected.
@@ -126,7 +121,7 @@ Public Class frm_Update3
         Dim _NowVersion As String
         Dim _NeoVersion As String
         Dim _StrFind As Integer
-        Dim exsit As Boolean = False
+        Dim HyphenFound As Boolean = False
         Dim _NumWork As Integer
         With UpdateInfor(UpdateModule)
             ' Cleared first, so an empty version on either side leaves the item not offered.
@@ -145,11 +140,11 @@ Public Class frm_Update3
                     ' "-03", then "03".
                     If _StrFind > 0 Then
                         _NowVersion = _NowVersion.Remove(0, _StrFind)
-                        exsit = True
+                        HyphenFound = True
                     End If
                     _NowVersion = _NowVersion.Replace("-", "")
                     _NowVersion = _NowVersion.Replace(",", "")
-                    If exsit = True Then
+                    If HyphenFound = True Then
                         ' When a hyphen was found and the rest is still not a number, the third
                         ' character is dropped. Example: "12b3" becomes "123".
                         If Integer.TryParse(_NowVersion, _NumWork) = False Then
@@ -163,16 +158,16 @@ Public Class frm_Update3
                     '* A string that is removed a number and an alphabet besides
                     '* version information of Neo
                     '************************************************************
-                    exsit = False
+                    HyphenFound = False
                     _NeoVersion = .AfterVersion.Replace(".", "")
                     _StrFind = _NeoVersion.IndexOf("-")
                     If _StrFind > 0 Then
                         _NeoVersion = _NeoVersion.Remove(0, _StrFind)
-                        exsit = True
+                        HyphenFound = True
                     End If
                     _NeoVersion = _NeoVersion.Replace("-", "")
                     _NeoVersion = _NeoVersion.Replace(",", "")
-                    If exsit = True Then
+                    If HyphenFound = True Then
                         If Integer.TryParse(_NeoVersion, _NumWork) = False Then
                             _NeoVersion = _NeoVersion.Remove(2, 1)
                         End If
