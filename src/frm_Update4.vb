@@ -60,7 +60,7 @@ Public Class frm_Update4
         Dim Loopc As Integer
         Dim ResultCode As Boolean
 
-        If UpdateCompReq = 0 Then
+        If UpdateCompReq = UPDATE_COMP_REQ.UPDATE_COMP_REQ_OFF Then
             UpdateCompReq = UPDATE_COMP_REQ.UPDATE_COMP_REQ_ON
             If Directory.Exists(UpdateTempPath) = False Then
                 Directory.CreateDirectory(UpdateTempPath)
@@ -119,8 +119,8 @@ Public Class frm_Update4
 
         Ctr_UpdateModuleFW = True
         Try
-            With UpdateInfor(0)
-                If .UpdateReq <> 0 Then
+            With UpdateInfor(UPDATE_ITEM.ITEM_FIRMWARE)
+                If .UpdateReq <> UPDATE_INF.UPDATE_TRUE Then
                     Exit Function
                 End If
 
@@ -188,8 +188,8 @@ Public Class frm_Update4
 
         Try
 
-            With UpdateInfor(2)
-                If .UpdateReq <> 0 Then
+            With UpdateInfor(UPDATE_ITEM.ITEM_C4000MANUAL)
+                If .UpdateReq <> UPDATE_INF.UPDATE_TRUE Then
                     Exit Function
                 End If
 
@@ -238,8 +238,8 @@ Public Class frm_Update4
         Ctr_UpdateModuleUtility = True
 
         Try
-            With UpdateInfor(1)
-                If .UpdateReq <> 0 Then
+            With UpdateInfor(UPDATE_ITEM.ITEM_UTILITY)
+                If .UpdateReq <> UPDATE_INF.UPDATE_TRUE Then
                     Exit Function
                 End If
 
@@ -288,18 +288,18 @@ Public Class frm_Update4
 
         'Set the proxy server
         Copy_SaverFile = True
-        Dim ProxyFunc = AppSettingInfor.ProxyCtr
+        Dim ProxyInfor = AppSettingInfor.ProxyCtr
 
-        Select Case ProxyFunc.Type
+        Select Case ProxyInfor.Type
             Case PROXY_TYPE.PROXY_OFF
                 MreqHttp.Proxy = Nothing
             Case PROXY_TYPE.PROXY_DEFAULT
                 MreqHttp.Proxy = System.Net.WebRequest.GetSystemWebProxy
             Case PROXY_TYPE.PROXY_SETTING
                 Dim proxy1 As System.Net.WebProxy
-                proxy1 = New System.Net.WebProxy(ProxyFunc.Address & ":" & ProxyFunc.Port)
-                If (ProxyFunc.Name <> "") And (ProxyFunc.Password <> "") Then
-                    proxy1.Credentials = New System.Net.NetworkCredential(ProxyFunc.Name, ProxyFunc.Password)
+                proxy1 = New System.Net.WebProxy(ProxyInfor.Address & ":" & ProxyInfor.Port)
+                If (ProxyInfor.Name <> "") And (ProxyInfor.Password <> "") Then
+                    proxy1.Credentials = New System.Net.NetworkCredential(ProxyInfor.Name, ProxyInfor.Password)
                 End If
                 MreqHttp.Proxy = proxy1
             Case Else
@@ -321,7 +321,7 @@ Public Class frm_Update4
         Label_SetCount.Text = Progress_Update.Value.ToString & "%"
         Try
             Do
-                readBuf = New Byte(32767) {}
+                readBuf = New Byte(GET_PACKET_SIZE) {}
                 'Configure a time-out
                 Mstream.ReadTimeout = 15000
 
@@ -449,7 +449,7 @@ Public Class frm_Update4
                 Application.DoEvents()
                 'USBstatus Check
                 USBStatus = frm_Main.USB_ConnectCheck(False)
-            Loop While USBStatus = 0
+            Loop While USBStatus = frm_Main.USBCONNECT_TYPE.USB_NONE_CONNECT
 
             Download_Start = True
 
@@ -501,7 +501,7 @@ Public Class frm_Update4
             End If
         End With
 
-        Req_AreaErace = IIf((ReqResult = 0) And (DLStatus = DLPRO_STATUS.DLSTA_IDLE), True, False)
+        Req_AreaErace = (ReqResult = 0) And (DLStatus = DLPRO_STATUS.DLSTA_IDLE)
 
     End Function
     ''' <summary>
@@ -576,7 +576,6 @@ Public Class frm_Update4
         '応答メッセージデータ　チェック
         Dim ReqResult As Long
         Dim DLStatus As DLPRO_STATUS = DLPRO_STATUS.DLSTA_IDLE
-        DLStatus = DLPRO_STATUS.DLSTA_IDLE
 
         With USBCtr
 
@@ -614,7 +613,7 @@ Public Class frm_Update4
             End If
         End With
 
-        End_Download = IIf((ReqResult = 0) And (DLStatus = DLPRO_STATUS.DLSTA_IDLE), True, False)
+        End_Download = (ReqResult = 0) And (DLStatus = DLPRO_STATUS.DLSTA_IDLE)
 
     End Function
     ''' <summary>
@@ -628,10 +627,10 @@ Public Class frm_Update4
         Thread.Sleep(WAIT_TIME)
 
         'システムシャットダウン
-        Shutdown_System = IIf(USBCtr.CommandCtr_String("DN", _
+        Shutdown_System = (USBCtr.CommandCtr_String("DN", _
                                      Response, _
                                      Class_USBCtr.ERROR_TYPE.ERR_CHECK, _
-                                     Class_USBCtr.CMD_TYPE.CMD_NORMAL) = 0, True, False)
+                                     Class_USBCtr.CMD_TYPE.CMD_NORMAL) = 0)
 
     End Function
     ''' <summary>
@@ -671,7 +670,7 @@ Public Class frm_Update4
 
         '放出　コマンド
         With Command
-            .Length = Nothing
+            .Length = 0
             Dim ControllCode As String = DLData.Substring(1, 1)
 
             'Write the header
@@ -690,7 +689,7 @@ Public Class frm_Update4
                 .Length += 1
             Next
         End With
-        If Command.Length <> Nothing Then
+        If Command.Length <> 0 Then
 
             With USBCtr
                 ReqResult = .CommandCtr_Binary(Command, _
@@ -726,7 +725,7 @@ Public Class frm_Update4
                 End If
             End With
         End If
-        Set_DownloadData = IIf((ReqResult = 0) And (DLStatus = DLPRO_STATUS.DLSTA_IDLE), True, False)
+        Set_DownloadData = (ReqResult = 0) And (DLStatus = DLPRO_STATUS.DLSTA_IDLE)
     End Function
     ''' <summary>
     ''' Response data status check
