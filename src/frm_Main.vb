@@ -47,22 +47,22 @@ Partial Public Class frm_Main
         Dim idxBuff As Integer
 
         For idxBuff = 1 To cmdArguLanguage.Length - 1
-            If (0 <> InStr(cmdArguLanguage(idxBuff), "/Language=en", CompareMethod.Text)) Then
+            If (0 <> InStr(cmdArguLanguage(idxBuff), CMDLINE_ENGLISH, CompareMethod.Text)) Then
                 System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.CreateSpecificCulture("en")
                 System.Threading.Thread.CurrentThread.CurrentUICulture = System.Threading.Thread.CurrentThread.CurrentCulture
-            ElseIf (0 <> InStr(cmdArguLanguage(idxBuff), "/Language=ja", CompareMethod.Text)) Then
+            ElseIf (0 <> InStr(cmdArguLanguage(idxBuff), CMDLINE_JAPANESE, CompareMethod.Text)) Then
                 System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.CreateSpecificCulture("ja")
                 System.Threading.Thread.CurrentThread.CurrentUICulture = System.Threading.Thread.CurrentThread.CurrentCulture
-            ElseIf (0 <> InStr(cmdArguLanguage(idxBuff), "/Language=de", CompareMethod.Text)) Then
+            ElseIf (0 <> InStr(cmdArguLanguage(idxBuff), CMDLINE_GERMAN, CompareMethod.Text)) Then
                 System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.CreateSpecificCulture("de")
                 System.Threading.Thread.CurrentThread.CurrentUICulture = System.Threading.Thread.CurrentThread.CurrentCulture
-            ElseIf (0 <> InStr(cmdArguLanguage(idxBuff), "/Language=es", CompareMethod.Text)) Then
+            ElseIf (0 <> InStr(cmdArguLanguage(idxBuff), CMDLINE_SPANISH, CompareMethod.Text)) Then
                 System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.CreateSpecificCulture("es")
                 System.Threading.Thread.CurrentThread.CurrentUICulture = System.Threading.Thread.CurrentThread.CurrentCulture
-            ElseIf (0 <> InStr(cmdArguLanguage(idxBuff), "/Language=fr", CompareMethod.Text)) Then
+            ElseIf (0 <> InStr(cmdArguLanguage(idxBuff), CMDLINE_FRENCH, CompareMethod.Text)) Then
                 System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.CreateSpecificCulture("fr")
                 System.Threading.Thread.CurrentThread.CurrentUICulture = System.Threading.Thread.CurrentThread.CurrentCulture
-            ElseIf (0 <> InStr(cmdArguLanguage(idxBuff), "/Language=it", CompareMethod.Text)) Then
+            ElseIf (0 <> InStr(cmdArguLanguage(idxBuff), CMDLINE_ITALIAN, CompareMethod.Text)) Then
                 System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.CreateSpecificCulture("it")
                 System.Threading.Thread.CurrentThread.CurrentUICulture = System.Threading.Thread.CurrentThread.CurrentCulture
             End If
@@ -85,10 +85,10 @@ Partial Public Class frm_Main
         Dim idxBuff As Integer
         Dim verInfo As FileVersionInfo = FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location)
 
-        ImageTempPath = Path.GetTempPath + "TORVONEX\C-4000\Work"
-        UpdateTempPath = Path.GetTempPath + "TORVONEX\C-4000\Update"
+        ImageTempPath = Path.GetTempPath + IMAGE_TEMP_FOLDER
+        UpdateTempPath = Path.GetTempPath + UPDATE_TEMP_FOLDER
         UpdateSaver = "http://www.torvonex.co.jp"
-        UpdateFolder = "SoftwareUpdate/C4000"
+        UpdateFolder = UPDATE_FOLDER
         AppTitle = My.Resources.MyResources.ReString_C4000Title
 
         Dim img As Bitmap
@@ -117,13 +117,13 @@ Partial Public Class frm_Main
         cmdArguments = System.Environment.GetCommandLineArgs()
 
         For idxBuff = 1 To cmdArguments.Length - 1
-            If (0 <> InStr(cmdArguments(idxBuff), "/TORVONEX", CompareMethod.Text)) Then
+            If (0 <> InStr(cmdArguments(idxBuff), CMDLINE_DEBUG, CompareMethod.Text)) Then
                 DebugMode = True
-            ElseIf (0 <> InStr(cmdArguments(idxBuff), "/UPDATE", CompareMethod.Text)) Then
+            ElseIf (0 <> InStr(cmdArguments(idxBuff), CMDLINE_UPDATE, CompareMethod.Text)) Then
                 UpdateCompletion = True
-            ElseIf (0 <> InStr(cmdArguments(idxBuff), "/UpInfo", CompareMethod.Text)) Then
+            ElseIf (0 <> InStr(cmdArguments(idxBuff), CMDLINE_SAVER, CompareMethod.Text)) Then
                 UpdateSaver = cmdArguments(idxBuff).Substring(InStr(cmdArguments(idxBuff), "="))
-            ElseIf (0 <> InStr(cmdArguments(idxBuff), "/UpFolder", CompareMethod.Text)) Then
+            ElseIf (0 <> InStr(cmdArguments(idxBuff), CMDLINE_FOLDER, CompareMethod.Text)) Then
                 UpdateFolder = cmdArguments(idxBuff).Substring(InStr(cmdArguments(idxBuff), "="))
             End If
         Next
@@ -141,8 +141,8 @@ Partial Public Class frm_Main
         Next
 
         '--- USB用メモリ確保 ---
-        Command.Data = New Byte(64) {}
-        Response.Data = New Byte(4160) {}
+        Command.Data = New Byte(Class_USBCtr.MAX_CMDBUF_SIZE) {}
+        Response.Data = New Byte(Class_USBCtr.MAX_RESBUF_SIZE) {}
 
         '--- USB接続情報確認 ---
         IntervalTimer_Tick(Nothing, Nothing)
@@ -339,14 +339,14 @@ Partial Public Class frm_Main
                     Exit While
                 End If
 
-                If (1 = (Response.Data(2) And 1)) Then              'HEX_BIN_00000001
+                If (STATUS_1.STA1_BUSY = (Response.Data(2) And STATUS_1.STA1_BUSY)) Then
                     USBConnectType = USBCONNECT_TYPE.USB_CONNECT_BUSY
-                ElseIf (2 = (Response.Data(2) And 2)) Then          'HEX_BIN_00000010
+                ElseIf (STATUS_1.STA1_REMODE = (Response.Data(2) And STATUS_1.STA1_REMODE)) Then
                     COMM_EXEC_STATUS = .CommandCtr_String("RT0", Response, Class_USBCtr.ERROR_TYPE.ERR_NONE_CHECK, Class_USBCtr.CMD_TYPE.CMD_NORMAL)
                     USBConnectType = USBCONNECT_TYPE.USB_CONNECT_BUSY
-                ElseIf (16 = (Response.Data(2) And 16)) Then        'HEX_BIN_00010000
+                ElseIf (STATUS_1.STA1_ERROR = (Response.Data(2) And STATUS_1.STA1_ERROR)) Then
                     USBConnectType = USBCONNECT_TYPE.USB_CONNECT_ERROR
-                ElseIf (8 = (Response.Data(2) And 8)) Then          'HEX_BIN_00001000
+                ElseIf (STATUS_1.STA1_WARNING = (Response.Data(2) And STATUS_1.STA1_WARNING)) Then
                     USBConnectType = USBCONNECT_TYPE.USB_CONNECT_WARNING
                 Else
                     USBConnectType = USBCONNECT_TYPE.USB_CONNECT_IDLE
@@ -372,11 +372,11 @@ Partial Public Class frm_Main
         Dim regkey(3) As RegistryKey
 
         If (True = Environment.Is64BitOperatingSystem) Then
-            regkey(1) = Registry.LocalMachine.OpenSubKey("SOFTWARE\WOW6432Node\TORVONEX CORPORATION\C-4000\Utility")
-            regkey(2) = Registry.LocalMachine.OpenSubKey("SOFTWARE\WOW6432Node\TORVONEX CORPORATION\C-4000\C-4000 Manual")
+            regkey(1) = Registry.LocalMachine.OpenSubKey(REGISTRY_64KEY_C4000_UTILITY)
+            regkey(2) = Registry.LocalMachine.OpenSubKey(REGISTRY_64KEY_C4000_MANUAL)
         Else
-            regkey(1) = Registry.LocalMachine.OpenSubKey("SOFTWARE\TORVONEX CORPORATION\C-4000\Utility")
-            regkey(2) = Registry.LocalMachine.OpenSubKey("SOFTWARE\TORVONEX CORPORATION\C-4000\C-4000 Manual")
+            regkey(1) = Registry.LocalMachine.OpenSubKey(REGISTRY_32KEY_C4000_UTILITY)
+            regkey(2) = Registry.LocalMachine.OpenSubKey(REGISTRY_32KEY_C4000_MANUAL)
         End If
 
         With UpdateInfor(UPDATE_ITEM.ITEM_UTILITY)
@@ -386,9 +386,9 @@ Partial Public Class frm_Main
                 .InstLanguage = ""
             Else
                 Try
-                    .BeforeVersion = regkey(1).GetValue("Version")
-                    .InstPath = regkey(1).GetValue("Path")
-                    .InstLanguage = regkey(1).GetValue("Language")
+                    .BeforeVersion = regkey(1).GetValue(REGISTRY_NAME_VERSION)
+                    .InstPath = regkey(1).GetValue(REGISTRY_NAME_PATH)
+                    .InstLanguage = regkey(1).GetValue(REGISTRY_NAME_LANGUAGE)
                 Catch exNull As System.NullReferenceException
                     .BeforeVersion = ""
                     .InstPath = ""
@@ -405,9 +405,9 @@ Partial Public Class frm_Main
                 .InstLanguage = ""
             Else
                 Try
-                    .BeforeVersion = regkey(2).GetValue("Version")
-                    .InstPath = regkey(2).GetValue("Path")
-                    .InstLanguage = regkey(2).GetValue("Language")
+                    .BeforeVersion = regkey(2).GetValue(REGISTRY_NAME_VERSION)
+                    .InstPath = regkey(2).GetValue(REGISTRY_NAME_PATH)
+                    .InstLanguage = regkey(2).GetValue(REGISTRY_NAME_LANGUAGE)
                 Catch exNull As System.NullReferenceException
                     .BeforeVersion = ""
                     .InstPath = ""
@@ -428,9 +428,9 @@ Partial Public Class frm_Main
             Select Case CtrFlag
                 Case FILE_CTR_FLAG.FILE_READ
                     If (True = Environment.Is64BitOperatingSystem) Then
-                        regkey = Registry.CurrentUser.OpenSubKey("SOFTWARE\WOW6432Node\TORVONEX CORPORATION\C-4000\Setting")
+                        regkey = Registry.CurrentUser.OpenSubKey(REGISTRY_64KEY_SETTING)
                     Else
-                        regkey = Registry.CurrentUser.OpenSubKey("SOFTWARE\TORVONEX CORPORATION\C-4000\Setting")
+                        regkey = Registry.CurrentUser.OpenSubKey(REGISTRY_32KEY_SETTING)
                     End If
 
                     If (regkey Is Nothing) Then
@@ -441,11 +441,11 @@ Partial Public Class frm_Main
                         .Password = ""
                     Else
                         Try
-                            .Type = CType(CInt(regkey.GetValue("Type")), PROXY_TYPE)
-                            .Address = regkey.GetValue("Address")
-                            .Port = regkey.GetValue("Port")
-                            .Name = regkey.GetValue("Name")
-                            Password = CType(regkey.GetValue("Password"), Byte())
+                            .Type = CType(CInt(regkey.GetValue(REGISTRY_SETTING_TYPE)), PROXY_TYPE)
+                            .Address = regkey.GetValue(REGISTRY_SETTING_ADDRESS)
+                            .Port = regkey.GetValue(REGISTRY_SETTING_PORT)
+                            .Name = regkey.GetValue(REGISTRY_SETTING_NAME)
+                            Password = CType(regkey.GetValue(REGISTRY_SETTING_PASSWORD), Byte())
                             If (Password Is Nothing) Then
                                 .Password = ""
                             Else
@@ -463,20 +463,20 @@ Partial Public Class frm_Main
                     End If
                 Case FILE_CTR_FLAG.FILE_WRITE
                     If (True = Environment.Is64BitOperatingSystem) Then
-                        regkey = Registry.CurrentUser.CreateSubKey("SOFTWARE\WOW6432Node\TORVONEX CORPORATION\C-4000\Setting")
+                        regkey = Registry.CurrentUser.CreateSubKey(REGISTRY_64KEY_SETTING)
                     Else
-                        regkey = Registry.CurrentUser.CreateSubKey("SOFTWARE\TORVONEX CORPORATION\C-4000\Setting")
+                        regkey = Registry.CurrentUser.CreateSubKey(REGISTRY_32KEY_SETTING)
                     End If
 
                     If (Not regkey Is Nothing) Then
                         Try
-                            regkey.SetValue("Type", .Type, RegistryValueKind.DWord)
-                            regkey.SetValue("Address", .Address, RegistryValueKind.String)
-                            regkey.SetValue("Port", .Port, RegistryValueKind.String)
-                            regkey.SetValue("Name", .Name, RegistryValueKind.String)
+                            regkey.SetValue(REGISTRY_SETTING_TYPE, .Type, RegistryValueKind.DWord)
+                            regkey.SetValue(REGISTRY_SETTING_ADDRESS, .Address, RegistryValueKind.String)
+                            regkey.SetValue(REGISTRY_SETTING_PORT, .Port, RegistryValueKind.String)
+                            regkey.SetValue(REGISTRY_SETTING_NAME, .Name, RegistryValueKind.String)
                             .Password = PasswordCryptogram(.Password)
                             Password = System.Text.Encoding.UTF8.GetBytes(.Password)
-                            regkey.SetValue("Password", Password, RegistryValueKind.Binary)
+                            regkey.SetValue(REGISTRY_SETTING_PASSWORD, Password, RegistryValueKind.Binary)
                         Catch exNull As System.NullReferenceException
                         End Try
                         regkey.Close()
@@ -593,7 +593,7 @@ CancelExit:
 
     Private Sub Menu_Manual_Click(sender As Object, e As EventArgs) Handles Menu_Manual.Click
 
-        Dim ManualPath As String = AppPath & "\C-4000 Utility Software Guide_" & UpdateInfor(UPDATE_ITEM.ITEM_UTILITY).InstLanguage & ".pdf"
+        Dim ManualPath As String = AppPath & "\" & USERS_MANUAL_NAME & UpdateInfor(UPDATE_ITEM.ITEM_UTILITY).InstLanguage & ".pdf"
 
         If (True = File.Exists(ManualPath)) Then
             System.Diagnostics.Process.Start(ManualPath)

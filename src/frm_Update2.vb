@@ -28,7 +28,7 @@ Public Class frm_Update2
 
         '檢核Proxy設定
         If (AppSettingInfor.ProxyCtr.Type = PROXY_TYPE.PROXY_SETTING) Then
-            If ((Check_ProxyAddress(AppSettingInfor.ProxyCtr.Address) = False) Or (Check_ProxyPort(AppSettingInfor.ProxyCtr.Port) = -1)) Then
+            If ((Check_ProxyAddress(AppSettingInfor.ProxyCtr.Address) = False) Or (Check_ProxyPort(AppSettingInfor.ProxyCtr.Port) = PROXY_PORT_ERR_CODE)) Then
                 Label1.Text = My.Resources.MyResources.ReString_UpdateMsg13
                 ProgressBar1.Style = ProgressBarStyle.Continuous
                 ProgressBar1.Value = 0
@@ -38,7 +38,7 @@ Public Class frm_Update2
         End If
 
         '下載檔案
-        GetFileString = Get_SaverFileString(UpdateSaver & "/" & UpdateFolder & "/UpdateInformation.txt")
+        GetFileString = Get_SaverFileString(UpdateSaver & "/" & UpdateFolder & "/" & UPDATE_INFOR_FILE)
 
         '檢核下載資訊(解析字串, 設定filename, filesize)
         CheckResult = Check_C4000_UpdateInfor(GetFileString)
@@ -120,22 +120,22 @@ Public Class frm_Update2
     Private Function Check_C4000_UpdateInfor(ByVal UpdateInforString As String) As Boolean
         Try
             Dim sLine() As String = Split(UpdateInforString, vbCrLf, -1, CompareMethod.Text)
-            If sLine(0) = "[Update Information]" Then
+            If sLine(0) = UPDATE_INFOR_HEADER Then
                 Dim sInfor() As String
                 Dim Loop1 As Integer
                 For Loop1 = 1 To sLine.Length - 1
                     sInfor = sLine(Loop1).Split(","c)
-                    Select Case sInfor(0)
-                        Case "Firmware_C4000"
+                    Select Case sInfor(UPDATE_INFOR_TYPE.UPDATE_MODULE)
+                        Case UPDATE_FIRMWARE_C4000
                             With UpdateInfor(UPDATE_ITEM.ITEM_FIRMWARE)
                                 If sInfor.Length < 9 Then
                                     .AfterVersion = .BeforeVersion
                                 Else
-                                    .AfterVersion = sInfor(3)
-                                    .AfterSUM = sInfor(4)
-                                    .UpdateFileName = UpdateSaver & "/" & UpdateFolder & "/" & sInfor(5) & "/" & .AfterVersion & "/" & sInfor(6)
-                                    .CopyFileName = UpdateTempPath & "\" & sInfor(6)
-                                    .FileSize = Integer.Parse(sInfor(7))
+                                    .AfterVersion = sInfor(UPDATE_INFOR_TYPE.UPDATE_VERSION)
+                                    .AfterSUM = sInfor(UPDATE_INFOR_TYPE.UPDATE_SUM)
+                                    .UpdateFileName = UpdateSaver & "/" & UpdateFolder & "/" & sInfor(UPDATE_INFOR_TYPE.UPDATE_FOLDER) & "/" & .AfterVersion & "/" & sInfor(UPDATE_INFOR_TYPE.UPDATE_FILENAME)
+                                    .CopyFileName = UpdateTempPath & "\" & sInfor(UPDATE_INFOR_TYPE.UPDATE_FILENAME)
+                                    .FileSize = Integer.Parse(sInfor(UPDATE_INFOR_TYPE.UPDATE_FILESIZE))
                                     If Is_PathInFolder(UpdateTempPath, .CopyFileName) Then
                                         Check_UpdateModule(UPDATE_ITEM.ITEM_FIRMWARE)
                                     Else
@@ -143,18 +143,18 @@ Public Class frm_Update2
                                     End If
                                 End If
                             End With
-                        Case "Win_Manual_C4000"
+                        Case UPDATE_WIN_MANUAL_C4000
                             '只下載當下OS相同語系的檔案 & 有安裝Software Manual模組
                             With UpdateInfor(UPDATE_ITEM.ITEM_C4000MANUAL)
-                                If ((.InstLanguage = sInfor(1)) AndAlso (.BeforeVersion <> "")) Then
+                                If ((.InstLanguage = sInfor(UPDATE_INFOR_TYPE.UPDATE_COUNTRY)) AndAlso (.BeforeVersion <> "")) Then
                                     If sInfor.Length < 9 Then
                                         .AfterVersion = .BeforeVersion
                                     Else
-                                        .AfterVersion = sInfor(3)
+                                        .AfterVersion = sInfor(UPDATE_INFOR_TYPE.UPDATE_VERSION)
                                         .AfterSUM = ""
-                                        .UpdateFileName = UpdateSaver & "/" & UpdateFolder & "/" & sInfor(5) & "/" & .AfterVersion & "/" & .InstLanguage & "/" & sInfor(6)
-                                        .CopyFileName = UpdateTempPath & "\" & sInfor(6)
-                                        .FileSize = Integer.Parse(sInfor(7))
+                                        .UpdateFileName = UpdateSaver & "/" & UpdateFolder & "/" & sInfor(UPDATE_INFOR_TYPE.UPDATE_FOLDER) & "/" & .AfterVersion & "/" & .InstLanguage & "/" & sInfor(UPDATE_INFOR_TYPE.UPDATE_FILENAME)
+                                        .CopyFileName = UpdateTempPath & "\" & sInfor(UPDATE_INFOR_TYPE.UPDATE_FILENAME)
+                                        .FileSize = Integer.Parse(sInfor(UPDATE_INFOR_TYPE.UPDATE_FILESIZE))
                                         If Is_PathInFolder(UpdateTempPath, .CopyFileName) Then
                                             Check_UpdateModule(UPDATE_ITEM.ITEM_C4000MANUAL)
                                         Else
@@ -163,18 +163,18 @@ Public Class frm_Update2
                                     End If
                                 End If
                             End With
-                        Case "Win_Utility"
+                        Case UPDATE_WIN_UTILITY
                             '只下載當下OS相同語系的檔案
                             With UpdateInfor(UPDATE_ITEM.ITEM_UTILITY)
-                                If ((.InstLanguage = sInfor(1)) AndAlso (.BeforeVersion <> "")) Then
+                                If ((.InstLanguage = sInfor(UPDATE_INFOR_TYPE.UPDATE_COUNTRY)) AndAlso (.BeforeVersion <> "")) Then
                                     If sInfor.Length < 9 Then
                                         .AfterVersion = .BeforeVersion
                                     Else
-                                        .AfterVersion = sInfor(3)
+                                        .AfterVersion = sInfor(UPDATE_INFOR_TYPE.UPDATE_VERSION)
                                         .AfterSUM = ""
-                                        .UpdateFileName = UpdateSaver & "/" & UpdateFolder & "/" & sInfor(5) & "/" & .AfterVersion & "/" & .InstLanguage & "/" & sInfor(6)
-                                        .CopyFileName = UpdateTempPath & "\" & sInfor(6)
-                                        .FileSize = Integer.Parse(sInfor(7))
+                                        .UpdateFileName = UpdateSaver & "/" & UpdateFolder & "/" & sInfor(UPDATE_INFOR_TYPE.UPDATE_FOLDER) & "/" & .AfterVersion & "/" & .InstLanguage & "/" & sInfor(UPDATE_INFOR_TYPE.UPDATE_FILENAME)
+                                        .CopyFileName = UpdateTempPath & "\" & sInfor(UPDATE_INFOR_TYPE.UPDATE_FILENAME)
+                                        .FileSize = Integer.Parse(sInfor(UPDATE_INFOR_TYPE.UPDATE_FILESIZE))
                                         If Is_PathInFolder(UpdateTempPath, .CopyFileName) Then
                                             Check_UpdateModule(UPDATE_ITEM.ITEM_UTILITY)
                                         Else
