@@ -91,9 +91,7 @@ Partial Public Class frm_Main
         UpdateFolder = UPDATE_FOLDER
         AppTitle = My.Resources.MyResources.ReString_C4000Title
 
-        Dim img As Bitmap
-        img = My.Resources.C4000_CommOff
-        PictureImage.Image = img
+        PictureImage.Image = My.Resources.C4000_CommOff
 
 
         '--- タイトルバーの設定 ---
@@ -213,12 +211,12 @@ Partial Public Class frm_Main
                                 COMM_RETRY_COUNT += 3
                             End If
                         Case 4
-                            ResString = .Binary2String(Response).ToString
+                            ResString = .Binary2String(Response)
                             DestinationCountry = CType(CInt(ResString), DESTINATION_COUNTRY)
                         Case 5
                             COMM_EXEC_STATUS = .CommandCtr_String("FTr", Response, Class_USBCtr.ERROR_TYPE.ERR_CHECK, Class_USBCtr.CMD_TYPE.CMD_NORMAL)
                         Case 6
-                            ResString = .Binary2String(Response).ToString
+                            ResString = .Binary2String(Response)
                             ftcdMonitor = CType(CInt(ResString), FT_CD_CTR)
                     End Select
 
@@ -274,44 +272,32 @@ Partial Public Class frm_Main
                         Button_Infor.Enabled = False
                         Button_Update.Enabled = False
                         Status_USB.Text = My.Resources.MyResources.ReString_NoneConnect
-                        Dim img As Bitmap
-                        img = My.Resources.C4000_CommOff
-                        PictureImage.Image = img
+                        PictureImage.Image = My.Resources.C4000_CommOff
                     Case USBCONNECT_TYPE.USB_CONNECT_IDLE
                         Button_Infor.Enabled = True
                         Button_Update.Enabled = True
                         Status_USB.Text = My.Resources.MyResources.ReString_ConnectIdle
-                        Dim img As Bitmap
-                        img = My.Resources.C4000_CommOn
-                        PictureImage.Image = img
+                        PictureImage.Image = My.Resources.C4000_CommOn
                     Case USBCONNECT_TYPE.USB_CONNECT_BUSY
                         Button_Infor.Enabled = False
                         Button_Update.Enabled = False
                         Status_USB.Text = My.Resources.MyResources.ReString_ConnectBusy
-                        Dim img As Bitmap
-                        img = My.Resources.C4000_CommOn
-                        PictureImage.Image = img
+                        PictureImage.Image = My.Resources.C4000_CommOn
                     Case USBCONNECT_TYPE.USB_CONNECT_ERROR
                         Button_Infor.Enabled = False
                         Button_Update.Enabled = True
                         Status_USB.Text = My.Resources.MyResources.ReString_ConnectError
-                        Dim img As Bitmap
-                        img = My.Resources.C4000_Error
-                        PictureImage.Image = img
+                        PictureImage.Image = My.Resources.C4000_Error
                     Case USBCONNECT_TYPE.USB_CONNECT_WARNING
                         Button_Infor.Enabled = True
                         Button_Update.Enabled = True
                         Status_USB.Text = My.Resources.MyResources.ReString_ConnectIdle
-                        Dim img As Bitmap
-                        img = My.Resources.C4000_CommOn
-                        PictureImage.Image = img
+                        PictureImage.Image = My.Resources.C4000_CommOn
                     Case USBCONNECT_TYPE.USB_CONNECT_BOOT
                         Button_Infor.Enabled = False
                         Button_Update.Enabled = True
                         Status_USB.Text = My.Resources.MyResources.ReString_ConnectError
-                        Dim img As Bitmap
-                        img = My.Resources.C4000_Error
-                        PictureImage.Image = img
+                        PictureImage.Image = My.Resources.C4000_Error
                 End Select
             End If
         End If
@@ -516,8 +502,7 @@ Partial Public Class frm_Main
                         ' 保存されている情報の読み直し
                         Call Get_RegistryValue()
 
-                        Dim Update1_rst As System.Windows.Forms.DialogResult = Update1Form.ShowDialog()
-                        Select Case Update1_rst
+                        Select Case Update1Form.ShowDialog()
                             Case DialogResult.Cancel
                                 Update1Form.Dispose()
                                 GoTo CancelExit
@@ -529,8 +514,7 @@ Partial Public Class frm_Main
                         Update1Form.Dispose()
                     Case 1
                         Dim Update2Form As New frm_Update2
-                        Dim Update2_rst As System.Windows.Forms.DialogResult = Update2Form.ShowDialog()
-                        Select Case Update2_rst
+                        Select Case Update2Form.ShowDialog()
                             Case DialogResult.Cancel
                                 Update2Form.Dispose()
                                 GoTo CancelExit
@@ -542,8 +526,7 @@ Partial Public Class frm_Main
                         Update2Form.Dispose()
                     Case 2
                         Dim Update3Form As New frm_Update3
-                        Dim Update3_rst As System.Windows.Forms.DialogResult = Update3Form.ShowDialog()
-                        Select Case Update3_rst
+                        Select Case Update3Form.ShowDialog()
                             Case DialogResult.Cancel
                                 Update3Form.Dispose()
                                 GoTo CancelExit
