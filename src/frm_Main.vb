@@ -181,7 +181,7 @@ Partial Public Class frm_Main
 
         Dim TargetBtn As frm_Main.BUTTON_TYPE
         Dim COMM_EXEC_STATUS As Long
-        Dim COMM_RETRY_COUNT As Integer = 0
+        Dim CommStep As Integer = 0
 
         IntervalTimer.Enabled = False
 
@@ -196,7 +196,7 @@ Partial Public Class frm_Main
 
             With USBCtr
                 While 1
-                    Select Case (COMM_RETRY_COUNT)
+                    Select Case (CommStep)
                         Case 0
                             COMM_EXEC_STATUS = .CommandCtr_String("RT1", Response, Class_USBCtr.ERROR_TYPE.ERR_CHECK, Class_USBCtr.CMD_TYPE.CMD_NORMAL)
                         Case 1
@@ -208,7 +208,7 @@ Partial Public Class frm_Main
                             If (BUTTON_TYPE.BUTTON_UPDATE <> TargetBtn) Then
                                 COMM_EXEC_STATUS = .CommandCtr_String("SAr", Response, Class_USBCtr.ERROR_TYPE.ERR_CHECK, Class_USBCtr.CMD_TYPE.CMD_NORMAL)
                             Else
-                                COMM_RETRY_COUNT += 3
+                                CommStep += 3
                             End If
                         Case 4
                             ResString = .Binary2String(Response)
@@ -221,12 +221,12 @@ Partial Public Class frm_Main
                     End Select
 
                     If (0 = COMM_EXEC_STATUS) Then
-                        COMM_RETRY_COUNT += 1
+                        CommStep += 1
                     Else
-                        COMM_RETRY_COUNT = 7
+                        CommStep = 7
                     End If
 
-                    If (7 <= COMM_RETRY_COUNT) Then
+                    If (7 <= CommStep) Then
                         Exit While
                     End If
                 End While
