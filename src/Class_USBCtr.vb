@@ -137,7 +137,7 @@ Public Class Class_USBCtr
                     ' Recv reports a timeout as success with a shortened Length, so the loop ends
                     ' on the first pass that gets no bytes. Any other error ends it with that
                     ' status.
-                    If 0 = lngRetcode Or SKIO_STS_WAIT_TIMEOUT = lngRetcode Then
+                    If SKIO_STS_SUCCESS = lngRetcode Or SKIO_STS_WAIT_TIMEOUT = lngRetcode Then
                         '成功 or タイムアウトなら、受信を継続
                     Else
                         'タイムアウト以外のエラーならメソッドは失敗とする。
@@ -208,7 +208,7 @@ Public Class Class_USBCtr
             ' lngP is advanced before the error check, so lngP = 3 below means the response read
             ' failed.
             lngP = lngP + 1
-            If 0 <> lngRetcode Then
+            If SKIO_STS_SUCCESS <> lngRetcode Then
                 'エラー発生
                 If ERROR_TYPE.ERR_CHECK = ErrCheck Then
                     'エラーメッセージ表示
@@ -276,7 +276,7 @@ Public Class Class_USBCtr
             End Select
 
             lngP = lngP + 1
-            If 0 <> lngRetcode Then
+            If SKIO_STS_SUCCESS <> lngRetcode Then
                 lngP = 3    'ループを抜ける
 
                 If ERROR_TYPE.ERR_CHECK = ErrCheck Then
