@@ -675,11 +675,11 @@ Public Class frm_Update4
 
             'Write the header
             If ControllCode = CTRCODE_ADRESS Then
-                .Data(0) = &H44S
-                .Data(1) = &H41S
+                .Data(0) = &H44
+                .Data(1) = &H41
             ElseIf ControllCode = CTRCODE_PROGRAM Then
-                .Data(0) = &H44S
-                .Data(1) = &H50S
+                .Data(0) = &H44
+                .Data(1) = &H50
 
             End If
 
